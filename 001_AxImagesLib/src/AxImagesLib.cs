@@ -462,13 +462,12 @@ namespace AxImagesLib {
     /// CoClass AxImageClass wraps interface AxImage
     /// </summary>
     /// <guid>{d58acc40-0874-4ab9-b67a-2524e65f7cd5}</guid>
-    [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.Guid("D58ACC40-0874-4AB9-B67A-2524E65F7CD5")]
     [System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfaces("AxImagesLib._IAxImageEvents" +
         "\u0000\u0000")]
     [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
-    public class AxImageClass : System.Object, IAxImage, AxImage, _IAxImageEvents_Event {
+    public partial class AxImageClass : System.Object, IAxImage, AxImage, _IAxImageEvents_Event {
         
         /// <summary>
         /// Each DispId must match the dispatch id of the same member in the component's type
@@ -614,19 +613,33 @@ namespace AxImagesLib {
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxPage ppAxPage, 
                         [System.Runtime.InteropServices.InAttribute()]
                         int Index);
+
+        [System.Runtime.InteropServices.DispIdAttribute(3)]
+        public virtual extern int PagesCount {
+            [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            get;
+        }
+
+        [System.Runtime.InteropServices.DispIdAttribute(4)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)]
+        public virtual extern AxPage get_Page(
+                        [System.Runtime.InteropServices.InAttribute()]
+                        int Index);
+
+        public virtual extern event _IAxImageEvents_InProgressEventHandler InProgress;
     }
 
     /// <summary>
     /// CoClass AxImageManagerClass wraps interface AxImageManager
     /// </summary>
     /// <guid>{9ceead01-ee9a-4a11-8f5c-6d0ef6754a51}</guid>
-    [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.Guid("9CEEAD01-EE9A-4A11-8F5C-6D0EF6754A51")]
     [System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfaces("AxImagesLib._IAxImageManager" +
         "Events\u0000\u0000")]
     [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
-    public class AxImageManagerClass : System.Object, IAxImageManager, AxImageManager, _IAxImageManagerEvents_Event {
+    public partial class AxImageManagerClass : System.Object, IAxImageManager, AxImageManager, _IAxImageManagerEvents_Event {
         
         /// <summary>
         /// The image comes back through an out parameter as a runtime wrapper around the

@@ -907,5 +907,30 @@ namespace AxImagesLib {
         [DispId(106), MethodImpl(MethodImplOptions.InternalCall)]
         void DrawF([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int dstLeft, [In] int dstTop, [In] int dstRight, [In] int dstBottom, [In] double SrcLeft, [In] double SrcTop, [In] double SrcRight, [In] double SrcBottom, [In] int Flags, [In] en_AXC_ScaleMethod smethod);
         #endregion
+
+        #region Properties
+
+        [DispId(2)]
+        int Width { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(3)]
+        int Height { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(14)]
+        AXC_PageFormat Format { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        /// <summary>
+        /// Code of the last failed call: severity (bit 31) | facility (bits 16-24) | code (bits 0-15).
+        /// </summary>
+        [DispId(18)]
+        int LastError { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(19)]
+        string PageName { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        [DispId(20)]
+        object Palette { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Struct)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: In, MarshalAs(UnmanagedType.Struct)] set; }
+        [DispId(21)]
+        int PaletteSize { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(23)]
+        bool IsGrayscale { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(42), MethodImpl(MethodImplOptions.InternalCall)]
+        int CountColors([In] int Flags);
+        #endregion
     }
 }

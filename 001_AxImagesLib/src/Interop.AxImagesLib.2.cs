@@ -356,6 +356,14 @@ namespace AxImagesLib
         void RemovePage(
             [Out(), MarshalAs(UnmanagedType.Interface)] out AxPage ppAxPage, 
             [In()] int Index);
+
+        [DispId(3)]
+        int PagesCount { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [DispId(4)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        AxPage get_Page([In()] int Index);
     }
     
     /// <summary>

@@ -10,8 +10,8 @@ namespace AxImagesLib
     /// breaks the binding without a compile error. The events come from _IAxPageEvents via the
     /// source interface named here.
     /// </summary>
-    [ComImport, Guid("0E3D3B38-C9CD-4C13-8C7A-C5B0CE49B605"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("AxImagesLib._IAxPageEvents\0\0")]
-    public class AxPageClass : IAxPage, AxPage, _IAxPageEvents_Event
+    [Guid("0E3D3B38-C9CD-4C13-8C7A-C5B0CE49B605"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("AxImagesLib._IAxPageEvents\0\0")]
+    public partial class AxPageClass : IAxPage, AxPage, _IAxPageEvents_Event
     {
         /// <summary>
         /// Hidden in the type library. It links this page to its owning image by index and is meant
@@ -301,5 +301,24 @@ namespace AxImagesLib
         /// </summary>
         [DispId(0x6a), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void DrawF([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int dstLeft, [In] int dstTop, [In] int dstRight, [In] int dstBottom, [In] double SrcLeft, [In] double SrcTop, [In] double SrcRight, [In] double SrcBottom, [In] int Flags, [In] en_AXC_ScaleMethod smethod);
+        [DispId(2)]
+        public virtual extern int Width { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(3)]
+        public virtual extern int Height { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(14)]
+        public virtual extern AXC_PageFormat Format { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(18)]
+        public virtual extern int LastError { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(19)]
+        public virtual extern string PageName { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        [DispId(20)]
+        public virtual extern object Palette { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Struct)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: In, MarshalAs(UnmanagedType.Struct)] set; }
+        [DispId(21)]
+        public virtual extern int PaletteSize { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(23)]
+        public virtual extern bool IsGrayscale { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(42), MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern int CountColors([In] int Flags);
+        public virtual extern event _IAxPageEvents_Fire_InProgressEventHandler Fire_InProgress;
     }
 }

@@ -1,0 +1,25 @@
+#!/bin/bash
+# Builds the whole suite (the native stand-ins in stubs/, then every project of Suite.sln into bin/)
+# and runs every test assembly (bin/*.Tests.dll) with the xunit console runner under mono.
+# Needs DISPLAY (an X server such as Xvfb) for the tests; "bash test.sh build" only builds.
+set -eo pipefail
+cd "$(dirname "$0")"
+mkdir -p bin
+for m in stubs/*/Makefile; do
+    [ -f "$m" ] && make -s -C "$(dirname "$m")" OUT="$PWD/bin"
+done
+dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly
+[ "$1" = build ] && exit 0
+runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+tests=$(ls bin/*.Tests.dll 2>/dev/null || true)
+if [ -z "$tests" ]; then echo "no test assemblies yet"; exit 0; fi
+export MONO_IOMAP=all
+cd bin
+set +e
+mono "$runner" $(basename -a $tests) -noshadow -parallel none | tee /tmp/xunit-$$.log
+rc=${PIPESTATUS[0]}
+# The runner's summary as the plain "N passed, N failed" line.
+grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' /tmp/xunit-$$.log | tr -dc '0-9 \n' \
+    | awk '{ t+=$1; e+=$2; f+=$3; s+=$4 } END { printf "%d passed, %d failed, %d skipped\n", t-e-f-s, e+f, s }'
+rm -f /tmp/xunit-$$.log
+exit $rc
