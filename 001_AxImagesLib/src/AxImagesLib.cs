@@ -627,7 +627,7 @@ namespace AxImagesLib {
                         [System.Runtime.InteropServices.InAttribute()]
                         int Index);
 
-        public virtual extern event _IAxImageEvents_InProgressEventHandler InProgress;
+        public virtual partial event _IAxImageEvents_InProgressEventHandler InProgress;
     }
 
     /// <summary>

@@ -319,6 +319,6 @@ namespace AxImagesLib
         public virtual extern bool IsGrayscale { [MethodImpl(MethodImplOptions.InternalCall)] get; }
         [DispId(42), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern int CountColors([In] int Flags);
-        public virtual extern event _IAxPageEvents_Fire_InProgressEventHandler Fire_InProgress;
+        public virtual partial event _IAxPageEvents_Fire_InProgressEventHandler Fire_InProgress;
     }
 }

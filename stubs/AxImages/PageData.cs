@@ -118,6 +118,21 @@ namespace AxImagesLib
             }
         }
 
+        private _IAxPageEvents_Fire_InProgressEventHandler m_InProgress;
+
+        public virtual partial event _IAxPageEvents_Fire_InProgressEventHandler Fire_InProgress
+        {
+            add { m_InProgress += value; }
+            remove { m_InProgress -= value; }
+        }
+
+        /// <summary>Raises Fire_InProgress: state 1 = enter (level = total steps), 2 = progress (level = steps done), 3 = leave.</summary>
+        internal void ReportProgress(int state, int level)
+        {
+            _IAxPageEvents_Fire_InProgressEventHandler handler = m_InProgress;
+            if (handler != null) handler(state, level);
+        }
+
         /// <summary>Makes a new page of the same format, palette and DPI with the given pixels.</summary>
         internal AxPageClass NewLike(int width, int height, uint[] pixels)
         {
@@ -130,6 +145,24 @@ namespace AxImagesLib
             p.m_XDpi = m_XDpi;
             p.m_YDpi = m_YDpi;
             return p;
+        }
+    }
+
+    public partial class AxImageClass
+    {
+        private _IAxImageEvents_InProgressEventHandler m_InProgress;
+
+        public virtual partial event _IAxImageEvents_InProgressEventHandler InProgress
+        {
+            add { m_InProgress += value; }
+            remove { m_InProgress -= value; }
+        }
+
+        /// <summary>Raises InProgress: state 1 = enter (level = total steps), 2 = progress (level = steps done), 3 = leave.</summary>
+        internal void ReportProgress(int state, int level)
+        {
+            _IAxImageEvents_InProgressEventHandler handler = m_InProgress;
+            if (handler != null) handler(state, level);
         }
     }
 }
