@@ -1,6 +1,7 @@
 // Stand-in for the native AxImages component (which is not on this machine): the page members
 // that describe a page and move it as a whole (size, format, palette, pixels, clipboard, page DC,
-// HBITMAP). Rectangles are Left, Top, Width, Height as the callers pass them.
+// HBITMAP). Rectangles are Left, Top, Right, Bottom edges (right and bottom exclusive), as the view's
+// GetSelRect gives them; (0, 0, Width, Height) is the whole page.
 namespace AxImagesLib
 {
     using System;
@@ -77,11 +78,15 @@ namespace AxImagesLib
             return p;
         }
 
-        /// <summary>Copy of the rectangle (clipped to the page) as a new page with the same format, palette, DPI, name and parameters.</summary>
-        internal AxPageClass CopyRect(int left, int top, int width, int height)
+        /// <summary>
+        /// Copy of the rectangle given as Left, Top, Right, Bottom edges (right and bottom exclusive,
+        /// as the view's GetSelRect gives them), clipped to the page, as a new page with the same
+        /// format, palette, DPI, name and parameters.
+        /// </summary>
+        internal AxPageClass CopyRect(int left, int top, int right, int bottom)
         {
             int l = Math.Max(0, left), t = Math.Max(0, top);
-            int r = Math.Min(m_Width, left + width), b = Math.Min(m_Height, top + height);
+            int r = Math.Min(m_Width, right), b = Math.Min(m_Height, bottom);
             if (r <= l || b <= t)
                 throw Fail(AxErrors.FacilityImaging, AxErrors.InvalidArgument);
             uint[] pixels = new uint[(r - l) * (b - t)];
