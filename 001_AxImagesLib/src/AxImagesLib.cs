@@ -475,16 +475,14 @@ namespace AxImagesLib {
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(1)]
         [System.Runtime.InteropServices.TypeLibFuncAttribute(System.Runtime.InteropServices.TypeLibFuncFlags.FHidden)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void Internal_Init();
+        public virtual partial void Internal_Init();
         
         /// <summary>
         /// FileName is passed as a BSTR, and bDeferred is marshaled as VARIANT_BOOL, where true is
         /// -1.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(2)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void LoadFromFile(
+        public virtual partial void LoadFromFile(
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
                         string FileName, 
@@ -501,8 +499,7 @@ namespace AxImagesLib {
         /// is 0, is not one of its members.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(6)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void Save(
+        public virtual partial void Save(
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
                         string FileName, 
@@ -530,8 +527,7 @@ namespace AxImagesLib {
         /// as a SAFEARRAY of bytes inside it.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(10)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void LoadFromMemory(
+        public virtual partial void LoadFromMemory(
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Struct)]
                         object ImageData);
@@ -595,8 +591,7 @@ namespace AxImagesLib {
                         int Index);
         
         [System.Runtime.InteropServices.DispIdAttribute(18)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void InsertPageCopy(
+        public virtual partial void InsertPageCopy(
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)]
                         AxPage pAxPage, 
@@ -608,22 +603,19 @@ namespace AxImagesLib {
         /// release it deterministically once it is no longer needed.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(19)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void RemovePage(
+        public virtual partial void RemovePage(
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxPage ppAxPage, 
                         [System.Runtime.InteropServices.InAttribute()]
                         int Index);
 
         [System.Runtime.InteropServices.DispIdAttribute(3)]
-        public virtual extern int PagesCount {
-            [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        public virtual partial int PagesCount {
             get;
         }
 
         [System.Runtime.InteropServices.DispIdAttribute(4)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)]
-        public virtual extern AxPage get_Page(
+        public virtual partial AxPage get_Page(
                         [System.Runtime.InteropServices.InAttribute()]
                         int Index);
 
@@ -646,20 +638,17 @@ namespace AxImagesLib {
         /// component's object.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(1)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void CreateImage(
+        public virtual partial void CreateImage(
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxImage ppAxImage);
         
         [System.Runtime.InteropServices.DispIdAttribute(2)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void Init();
+        public virtual partial void Init();
         
         /// <summary>
         /// TypeArray is marshaled as a VARIANT, so a managed array goes across as a SAFEARRAY.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(5)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void PageFromClipboard(
+        public virtual partial void PageFromClipboard(
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxPage ppAxPage, 
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Struct)]
@@ -670,8 +659,7 @@ namespace AxImagesLib {
         /// = 16711680.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(6)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void CreateNewPage(
+        public virtual partial void CreateNewPage(
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxPage ppAxPage, 
                         [System.Runtime.InteropServices.InAttribute()]
                         int Width, 
@@ -687,8 +675,7 @@ namespace AxImagesLib {
         /// process when the handle value does not fit in an int.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(7)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void CreatePageFromHBitmap(
+        public virtual partial void CreatePageFromHBitmap(
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)] out AxPage ppPage, 
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.ComAliasName("stdole.OLE_HANDLE")]
@@ -725,8 +712,7 @@ namespace AxImagesLib {
         /// Both strings are marshaled as BSTRs.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(9)]
-        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
-        public virtual extern void UnlockDemo(
+        public virtual partial void UnlockDemo(
                         [System.Runtime.InteropServices.InAttribute()]
                         [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
                         string Code, 

@@ -27,76 +27,76 @@ namespace AxImagesLib
         public virtual extern void Draw([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int XDest, [In] int YDest, [In] int Width, [In] int Height, [In] int XSrc, [In] int YSrc, [In] int Flags);
         [DispId(5), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void StretchDraw([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int XDest, [In] int YDest, [In] int DestWidth, [In] int DestHeight, [In] int XSrc, [In] int YSrc, [In] int SrcWidth, [In] int SrcHeight, [In] int Flags, [In] en_AXC_ScaleMethod ScaleMethod);
-        [DispId(6), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Crop([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(6)]
+        public virtual partial void Crop([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
         [DispId(7), TypeLibFunc(TypeLibFuncFlags.FHidden), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void SetView([In, MarshalAs(UnmanagedType.Interface)] AxView pView);
-        [DispId(8), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Scale([In] int Width, [In] int Height, [In] en_AXC_ScaleMethod ScaleMethod);
-        [DispId(9), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Invert([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(10), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Flip([In] bool bVertical);
-        [DispId(11), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void ToGrayscale([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(12), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Rotate([In] AXC_FastRotate angle);
-        [DispId(13), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FreeRotate([In] double angle, [In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_FreeRotate RotateType, [In] int Flags);
+        [DispId(8)]
+        public virtual partial void Scale([In] int Width, [In] int Height, [In] en_AXC_ScaleMethod ScaleMethod);
+        [DispId(9)]
+        public virtual partial void Invert([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(10)]
+        public virtual partial void Flip([In] bool bVertical);
+        [DispId(11)]
+        public virtual partial void ToGrayscale([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(12)]
+        public virtual partial void Rotate([In] AXC_FastRotate angle);
+        [DispId(13)]
+        public virtual partial void FreeRotate([In] double angle, [In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_FreeRotate RotateType, [In] int Flags);
         [DispId(15), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void DecodePage();
-        [DispId(0x10), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void GetDPI(out int Xdpi, out int Ydpi);
+        [DispId(0x10)]
+        public virtual partial void GetDPI(out int Xdpi, out int Ydpi);
         [DispId(0x11), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void SetDPI([In] int Xdpi, [In] int Ydpi);
-        [DispId(0x16), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void ConvertToFormat([In] AXC_PageFormat nFormat);
+        [DispId(0x16)]
+        public virtual partial void ConvertToFormat([In] AXC_PageFormat nFormat);
         /// <summary>
         /// Each Split method returns three new pages through out parameters, one per component, in
         /// the order the names give (R, G, B here).
         /// </summary>
-        [DispId(0x18), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SplitRGB([MarshalAs(UnmanagedType.Interface)] out AxPage ppRpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppGpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppBpage);
+        [DispId(0x18)]
+        public virtual partial void SplitRGB([MarshalAs(UnmanagedType.Interface)] out AxPage ppRpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppGpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppBpage);
         [DispId(0x19), TypeLibFunc(TypeLibFuncFlags.FHidden), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void _InitByXCPage([In] uint pXCPage);
-        [DispId(0x1a), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SplitHLS([MarshalAs(UnmanagedType.Interface)] out AxPage ppHpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppLpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppSpage);
-        [DispId(0x1b), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SplitYUV([MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppUpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppVpage);
-        [DispId(0x1c), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SplitYIQ([MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppIpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppQpage);
-        [DispId(0x1d), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SplitXYZ([MarshalAs(UnmanagedType.Interface)] out AxPage ppXpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppZpage);
-        [DispId(30), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SwapChannels([In] AXC_SwapChannels ChSwap);
-        [DispId(0x1f), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Contrast([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x20), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Brightness([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x21), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void GammaCorrection([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x22), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void StdMatrixfilter([In] AXC_StandartMatrixfilters Filter);
-        [DispId(0x23), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterMosaic([In] int xAmount, [In] int yAmount, [In] AXC_MosaicType MosaicType);
-        [DispId(0x24), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterNoise([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int Level, [In] AXC_NoiseType NoiseType);
-        [DispId(0x25), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void AutoContrast([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x26), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterDustScratch([In] int Radius, [In] int Thresh, [In] int Flags);
-        [DispId(0x27), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterDespeckle([In] int Flags);
-        [DispId(40), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void CopyFormatParamsFrom([In, MarshalAs(UnmanagedType.Interface)] AxPage pPageFrom);
+        [DispId(0x1a)]
+        public virtual partial void SplitHLS([MarshalAs(UnmanagedType.Interface)] out AxPage ppHpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppLpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppSpage);
+        [DispId(0x1b)]
+        public virtual partial void SplitYUV([MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppUpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppVpage);
+        [DispId(0x1c)]
+        public virtual partial void SplitYIQ([MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppIpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppQpage);
+        [DispId(0x1d)]
+        public virtual partial void SplitXYZ([MarshalAs(UnmanagedType.Interface)] out AxPage ppXpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppYpage, [MarshalAs(UnmanagedType.Interface)] out AxPage ppZpage);
+        [DispId(30)]
+        public virtual partial void SwapChannels([In] AXC_SwapChannels ChSwap);
+        [DispId(0x1f)]
+        public virtual partial void Contrast([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x20)]
+        public virtual partial void Brightness([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x21)]
+        public virtual partial void GammaCorrection([In] double R, [In] double G, [In] double B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x22)]
+        public virtual partial void StdMatrixfilter([In] AXC_StandartMatrixfilters Filter);
+        [DispId(0x23)]
+        public virtual partial void FilterMosaic([In] int xAmount, [In] int yAmount, [In] AXC_MosaicType MosaicType);
+        [DispId(0x24)]
+        public virtual partial void FilterNoise([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int Level, [In] AXC_NoiseType NoiseType);
+        [DispId(0x25)]
+        public virtual partial void AutoContrast([In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x26)]
+        public virtual partial void FilterDustScratch([In] int Radius, [In] int Thresh, [In] int Flags);
+        [DispId(0x27)]
+        public virtual partial void FilterDespeckle([In] int Flags);
+        [DispId(40)]
+        public virtual partial void CopyFormatParamsFrom([In, MarshalAs(UnmanagedType.Interface)] AxPage pPageFrom);
         [DispId(0x29), TypeLibFunc(TypeLibFuncFlags.FHidden), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void _InternalGetXCPage(out uint pXCPage);
-        [DispId(0x2d), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterMedian([In] int Radius, [In] int Flags);
-        [DispId(0x2e), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Deskew([In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_FreeRotate RotateType, [In] AXC_ColorFlags Flags);
-        [DispId(0x2f), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Shear([In] double angle, [In] bool bVertical, [In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_Shear ShearType, [In] AXC_ColorFlags ColorFlags);
+        [DispId(0x2d)]
+        public virtual partial void FilterMedian([In] int Radius, [In] int Flags);
+        [DispId(0x2e)]
+        public virtual partial void Deskew([In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_FreeRotate RotateType, [In] AXC_ColorFlags Flags);
+        [DispId(0x2f)]
+        public virtual partial void Shear([In] double angle, [In] bool bVertical, [In, ComAliasName("stdole.OLE_COLOR")] uint bkColor, [In] AXC_Shear ShearType, [In] AXC_ColorFlags ColorFlags);
         /// <summary>
         /// The getter and setter share DispId 0x30 because COM exposes them as one indexed property
         /// (PixelIndex[X, Y]). Both halves must keep the same ID and the same leading index
@@ -114,44 +114,44 @@ namespace AxImagesLib
         public virtual extern int get_Channel([In] int X, [In] int Y, [In] AXC_Channel Chanel);
         [DispId(0x31), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         public virtual extern void set_Channel([In] int X, [In] int Y, [In] AXC_Channel Chanel, [In] int pVal);
-        [DispId(50), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void GetPixel([In] int X, [In] int Y, [ComAliasName("stdole.OLE_COLOR")] out uint PixelColor);
-        [DispId(0x33), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void SetPixel([In] int X, [In] int Y, [In, ComAliasName("stdole.OLE_COLOR")] uint PixelColor, [In] AXC_ColorFlags Flags);
+        [DispId(50)]
+        public virtual partial void GetPixel([In] int X, [In] int Y, [ComAliasName("stdole.OLE_COLOR")] out uint PixelColor);
+        [DispId(0x33)]
+        public virtual partial void SetPixel([In] int X, [In] int Y, [In, ComAliasName("stdole.OLE_COLOR")] uint PixelColor, [In] AXC_ColorFlags Flags);
         [DispId(0x34), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void ReplaceColor([In, ComAliasName("stdole.OLE_COLOR")] uint From, [In, ComAliasName("stdole.OLE_COLOR")] uint To, [In] AXC_ColorFlags ColrFlags, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
         /// <summary>
         /// The page DC comes back through the out parameter and is a raw OLE_HANDLE held as a
         /// 32-bit int. It is paired with ReleasePageDC, which takes that same handle.
         /// </summary>
-        [DispId(0x35), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void CreatePageDC([In, ComAliasName("stdole.OLE_HANDLE")] int BaseDC, [ComAliasName("stdole.OLE_HANDLE")] out int pPageDC, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x36), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void ReleasePageDC([In, ComAliasName("stdole.OLE_HANDLE")] int PageDC);
+        [DispId(0x35)]
+        public virtual partial void CreatePageDC([In, ComAliasName("stdole.OLE_HANDLE")] int BaseDC, [ComAliasName("stdole.OLE_HANDLE")] out int pPageDC, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x36)]
+        public virtual partial void ReleasePageDC([In, ComAliasName("stdole.OLE_HANDLE")] int PageDC);
         /// <summary>
         /// PaletteItem is a property indexed by item position and carries an OLE_COLOR. The setter
         /// below repeats DispId 0x37 written in decimal as 55, so the two must keep matching if
         /// either changes.
         /// </summary>
-        [DispId(0x37), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
+        [DispId(0x37), SpecialName]
         [return: ComAliasName("stdole.OLE_COLOR")]
-        public virtual extern uint get_PaletteItem([In] int ItemIndex);
-        [DispId(55), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
-        public virtual extern void set_PaletteItem([In] int ItemIndex, [In, ComAliasName("stdole.OLE_COLOR")] uint pVal);
-        [DispId(0x3a), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void OptimizePalette();
-        [DispId(0x3b), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void ColorBalance([In] int R, [In] int G, [In] int B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(60), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void AdjustHLS([In] double H, [In] double L, [In] double S, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        public virtual partial uint get_PaletteItem([In] int ItemIndex);
+        [DispId(55), SpecialName]
+        public virtual partial void set_PaletteItem([In] int ItemIndex, [In, ComAliasName("stdole.OLE_COLOR")] uint pVal);
+        [DispId(0x3a)]
+        public virtual partial void OptimizePalette();
+        [DispId(0x3b)]
+        public virtual partial void ColorBalance([In] int R, [In] int G, [In] int B, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(60)]
+        public virtual partial void AdjustHLS([In] double H, [In] double L, [In] double S, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
         [DispId(0x3d), TypeLibFunc(TypeLibFuncFlags.FHidden), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void _Internal_ViewIsDestroying();
         /// <summary>
         /// ImType has no [In] attribute, but as a value parameter it is still marshalled inward
         /// only.
         /// </summary>
-        [DispId(0x3e), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void CopyToClipboard(AXC_CopyClipboard ImType, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x3e)]
+        public virtual partial void CopyToClipboard(AXC_CopyClipboard ImType, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
         [DispId(0x3f), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void ClearFormatParams();
         [DispId(0x40), MethodImpl(MethodImplOptions.InternalCall)]
@@ -180,32 +180,32 @@ namespace AxImagesLib
         public virtual extern string get_FormatStringParameter([In] int ParamID);
         [DispId(0x44), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         public virtual extern void set_FormatStringParameter([In] int ParamID, [In, MarshalAs(UnmanagedType.BStr)] string pVal);
-        [DispId(0x45), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Place([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy, [In] AXC_ColorFlags ColorFlags);
+        [DispId(0x45)]
+        public virtual partial void Place([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy, [In] AXC_ColorFlags ColorFlags);
         [DispId(70), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void AlphaPlace([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy, [In] int Alpha, [In] AXC_ColorFlags ColorFlags);
-        [DispId(0x47), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Tile([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int DestLeft, [In] int DestTop, [In] int DestRight, [In] int DestBottom, [In] int SrcLeft, [In] int SrcTop, [In] int SrcRight, [In] int SrcBottom, [In] int OriginX, [In] int OriginY, [In] AXC_ColorFlags ColorFlags);
+        [DispId(0x47)]
+        public virtual partial void Tile([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int DestLeft, [In] int DestTop, [In] int DestRight, [In] int DestBottom, [In] int SrcLeft, [In] int SrcTop, [In] int SrcRight, [In] int SrcBottom, [In] int OriginX, [In] int OriginY, [In] AXC_ColorFlags ColorFlags);
         [DispId(0x48), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void AlphaTile([In, MarshalAs(UnmanagedType.Interface)] AxPage SrcPage, [In] int DestLeft, [In] int DestTop, [In] int DestRight, [In] int DestBottom, [In] int SrcLeft, [In] int SrcTop, [In] int SrcRight, [In] int SrcBottom, [In] int OriginX, [In] int OriginY, [In] int Alpha, [In] AXC_ColorFlags ColorFlags);
         [DispId(0x49), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void Empty();
-        [DispId(0x4b), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Blend([In, MarshalAs(UnmanagedType.Interface)] AxPage pAxPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy, [In] AXC_BlendMode BlendMode, [In] int Flags);
-        [DispId(0x4c), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Fill([In, ComAliasName("stdole.OLE_COLOR")] uint FillColor, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] AXC_ColorFlags ColorFlags);
-        [DispId(0x4d), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FillChannel([In] AXC_Channel Channel, [In] int Level, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x4e), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void InvertChannel([In] AXC_Channel Channel, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
-        [DispId(0x4f), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void Clone([MarshalAs(UnmanagedType.Interface)] out AxPage ppClonedPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x4b)]
+        public virtual partial void Blend([In, MarshalAs(UnmanagedType.Interface)] AxPage pAxPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy, [In] AXC_BlendMode BlendMode, [In] int Flags);
+        [DispId(0x4c)]
+        public virtual partial void Fill([In, ComAliasName("stdole.OLE_COLOR")] uint FillColor, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] AXC_ColorFlags ColorFlags);
+        [DispId(0x4d)]
+        public virtual partial void FillChannel([In] AXC_Channel Channel, [In] int Level, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x4e)]
+        public virtual partial void InvertChannel([In] AXC_Channel Channel, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
+        [DispId(0x4f)]
+        public virtual partial void Clone([MarshalAs(UnmanagedType.Interface)] out AxPage ppClonedPage, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom);
         /// <summary>
         /// SrcChannel has no [In] attribute. Being a by-value enum, it is still marshalled inward
         /// only.
         /// </summary>
-        [DispId(80), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void CopyChannel([In] AXC_Channel DestChannel, [In, MarshalAs(UnmanagedType.Interface)] AxPage FromPage, AXC_Channel SrcChannel, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int SrcX, [In] int SrcY);
+        [DispId(80)]
+        public virtual partial void CopyChannel([In] AXC_Channel DestChannel, [In, MarshalAs(UnmanagedType.Interface)] AxPage FromPage, AXC_Channel SrcChannel, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int SrcX, [In] int SrcY);
         [DispId(0x51), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void AlphaCopy([In, MarshalAs(UnmanagedType.Interface)] AxPage pFromPage, [In] AXC_Channel Channel, [In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In] int sx, [In] int sy);
         [DispId(0x52), MethodImpl(MethodImplOptions.InternalCall)]
@@ -238,9 +238,9 @@ namespace AxImagesLib
         /// The return value is a GDI handle held as a 32-bit int (OLE_HANDLE). The marshaller gives
         /// the caller no ownership wrapper, so releasing it is up to the caller.
         /// </summary>
-        [DispId(90), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
+        [DispId(90), SpecialName]
         [return: ComAliasName("stdole.OLE_HANDLE")]
-        public virtual extern int get_HBitmap([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int Flags);
+        public virtual partial int get_HBitmap([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int Flags);
         /// <summary>
         /// Returns an OLE_HANDLE as a 32-bit int. hSection and Offset go straight through to the
         /// native call.
@@ -277,10 +277,10 @@ namespace AxImagesLib
         /// as a VARIANT. The managed array handed in is marshalled to a SAFEARRAY inside that
         /// VARIANT.
         /// </summary>
-        [DispId(0x62), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterMatrix([In] int Dimention, [In] int Divisor, [In] int BaseOffset, [In, MarshalAs(UnmanagedType.Struct)] object Coefficients, [In] int Flags);
-        [DispId(0x63), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern void FilterTable([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In, MarshalAs(UnmanagedType.Struct)] object B_Table, [In, MarshalAs(UnmanagedType.Struct)] object G_Table, [In, MarshalAs(UnmanagedType.Struct)] object R_Table);
+        [DispId(0x62)]
+        public virtual partial void FilterMatrix([In] int Dimention, [In] int Divisor, [In] int BaseOffset, [In, MarshalAs(UnmanagedType.Struct)] object Coefficients, [In] int Flags);
+        [DispId(0x63)]
+        public virtual partial void FilterTable([In] int Left, [In] int Top, [In] int Right, [In] int Bottom, [In, MarshalAs(UnmanagedType.Struct)] object B_Table, [In, MarshalAs(UnmanagedType.Struct)] object G_Table, [In, MarshalAs(UnmanagedType.Struct)] object R_Table);
         [DispId(0x65), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void Print([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int DestLeft, [In] int DestTop, [In] int DestRight, [In] int DestBottom, [In] int SrcLeft, [In] int SrcTop, [In] int SrcRight, [In] int SrcBottom, [In] int Flags);
         [DispId(0x66), MethodImpl(MethodImplOptions.InternalCall)]
@@ -302,23 +302,23 @@ namespace AxImagesLib
         [DispId(0x6a), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void DrawF([In, ComAliasName("stdole.OLE_HANDLE")] int hDC, [In] int dstLeft, [In] int dstTop, [In] int dstRight, [In] int dstBottom, [In] double SrcLeft, [In] double SrcTop, [In] double SrcRight, [In] double SrcBottom, [In] int Flags, [In] en_AXC_ScaleMethod smethod);
         [DispId(2)]
-        public virtual extern int Width { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        public virtual partial int Width { get; }
         [DispId(3)]
-        public virtual extern int Height { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        public virtual partial int Height { get; }
         [DispId(14)]
-        public virtual extern AXC_PageFormat Format { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        public virtual partial AXC_PageFormat Format { get; }
         [DispId(18)]
-        public virtual extern int LastError { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        public virtual partial int LastError { get; }
         [DispId(19)]
-        public virtual extern string PageName { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        public virtual partial string PageName { [return: MarshalAs(UnmanagedType.BStr)] get; }
         [DispId(20)]
-        public virtual extern object Palette { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Struct)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: In, MarshalAs(UnmanagedType.Struct)] set; }
+        public virtual partial object Palette { [return: MarshalAs(UnmanagedType.Struct)] get; [param: In, MarshalAs(UnmanagedType.Struct)] set; }
         [DispId(21)]
-        public virtual extern int PaletteSize { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        public virtual partial int PaletteSize { get; }
         [DispId(23)]
-        public virtual extern bool IsGrayscale { [MethodImpl(MethodImplOptions.InternalCall)] get; }
-        [DispId(42), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern int CountColors([In] int Flags);
+        public virtual partial bool IsGrayscale { get; }
+        [DispId(42)]
+        public virtual partial int CountColors([In] int Flags);
         public virtual partial event _IAxPageEvents_Fire_InProgressEventHandler Fire_InProgress;
     }
 }
