@@ -19,6 +19,8 @@ namespace ScanerDemo
 
         private System.Windows.Forms.Form m_Parent;
         private Caller m_Caller;
+        // Kept here for as long as the library may call it back.
+        private Twain_Def.Get_Data_Func m_GetDataProc;
 
         /// <summary>
         /// With bInit false no TWAIN object is created, so m_object stays 0 and every operation
@@ -176,7 +178,7 @@ namespace ScanerDemo
 			//
 			// Set Callback function
 			//
-			ret = Twain_Def.SXC_SetProc(m_object, new Twain_Def.Get_Data_Func(this.CallbackFunc), 0);
+			ret = Twain_Def.SXC_SetProc(m_object, m_GetDataProc = new Twain_Def.Get_Data_Func(this.CallbackFunc), 0);
 			// This result is only written to the debug output and is not passed to TraceError, so
 			// a failed registration does not throw here.
 			Debuggi.WriteLine("SXC_Proc", ret);
@@ -356,7 +358,7 @@ namespace ScanerDemo
 			int ret = Twain_Def.SXC_GetSourcesInfo(m_object, SrcNum, allData);
 			Debuggi.WriteLine("SXC_GetSourcesInfo", ret);
 
-			int cur_data = allData.ToInt32();
+			long cur_data = allData.ToInt64();
 			// Each record is copied into a managed struct, stepping the address by Size.
 			for(int i=0; i<SrcNum; ++i)
 			{

@@ -154,7 +154,7 @@ namespace ScanerDemo
 
 			// Runs after base.Dispose and whether or not disposing is true, so the unmanaged copy
 			// is released on every dispose path.
-			if (m_BitmapData.ToInt32() > 0)
+			if (m_BitmapData != IntPtr.Zero)
 				Marshal.FreeHGlobal(m_BitmapData);
 		}
 
@@ -231,7 +231,15 @@ namespace ScanerDemo
 					
 				// The Bitmap constructor with a scan0 pointer wraps existing memory, so
 				// DataSizePadded must be the stride GDI+ expects, a multiple of four bytes.
-				m_Bitmap = new System.Drawing.Bitmap(width, height, DataSizePadded, pixel_format, bitmap_data);
+				// Mono's GDI+ steps four bytes a pixel through wrapped 24 bpp memory, so 24 bpp rows
+				// are copied into a bitmap of its own instead.
+				if (pixel_format == System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+					m_Bitmap = CopyOfRows(width, height, DataSizePadded, pixel_format, bitmap_data);
+				else
+					m_Bitmap = new System.Drawing.Bitmap(width, height, DataSizePadded, pixel_format, bitmap_data);
+				// The colour table of an indexed DIB (grey levels, for instance) replaces GDI+'s
+				// default palette.
+				SetPalette(m_Bitmap, palette, cp);
 			}
 			catch (Exception ex)
 			{

@@ -9,7 +9,7 @@ Partial Class frmChild
             End If
         End If
         MyBase.Dispose(disposing)
-        If m_BitmapData.ToInt32() > 0 Then
+        If m_BitmapData <> IntPtr.Zero Then
             System.Runtime.InteropServices.Marshal.FreeHGlobal(m_BitmapData)
         End If
     End Sub

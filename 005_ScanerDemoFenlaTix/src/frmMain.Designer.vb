@@ -140,6 +140,7 @@ Partial Class frmMain
         'mnuView_Statusbar
         '
         Me.mnuView_Statusbar.Index = 1
+        Me.mnuView_Statusbar.Checked = True
         Me.mnuView_Statusbar.Text = "Statusbar"
         '
         'mnuWindow

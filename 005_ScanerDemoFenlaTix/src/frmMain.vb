@@ -90,12 +90,90 @@ Public Class frmMain
         m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.Uninit)
     End Sub
 
+    Private Sub mnuTwain_DS_SelDef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.SelectDefaultDataSource)
+    End Sub
+
+    Private Sub mnuTwain_DS_GetSrcNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.GetNumberOfSources)
+    End Sub
+
+    Private Sub mnuTwain_DS_Open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.OpenDataSource)
+    End Sub
+
+    Private Sub mnuTwain_DS_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.CloseDataSource)
+    End Sub
+
+    Private Sub mnuTwain_GetOSEStat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.GetOSEStat)
+    End Sub
+
+    Private Sub mnuTwain_ScanOpt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.GetSetScanOpt)
+    End Sub
+
+    Private Sub mnuTwain_CorrectBC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_TwainScaner.CorrectBrightnessContrast)
+    End Sub
+
+    '================ WIA ====================
+
+    Private Sub mnuWia_CreateObj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.Init)
+    End Sub
+
+    Private Sub mnuWia_SelDevUI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.SelectDataSourceUI)
+    End Sub
+
+    Private Sub mnuWia_SelDevbyID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.SelectDataSourceByID)
+    End Sub
+
+    Private Sub mnuWia_DoTransUI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.ScanUI)
+    End Sub
+
+    Private Sub mnuWia_DoTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.Scan)
+    End Sub
+
+    Private Sub mnuWia_DelObj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        m_Caller.CallDemoFunc(Me, AddressOf m_WiaScaner.Uninit)
+    End Sub
+
+    '================ Window / View ====================
+
+    Private Sub mnuWindow_Cascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindow_Cascade.Click
+        Me.LayoutMdi(MdiLayout.Cascade)
+    End Sub
+
+    Private Sub mnuWindow_HorTile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindow_HorTile.Click
+        Me.LayoutMdi(MdiLayout.TileHorizontal)
+    End Sub
+
+    Private Sub mnuWindow_VerTile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindow_VerTile.Click
+        Me.LayoutMdi(MdiLayout.TileVertical)
+    End Sub
+
+    Private Sub mnuWindow_ArrangeIcons_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindow_ArrangeIcons.Click
+        Me.LayoutMdi(MdiLayout.ArrangeIcons)
+    End Sub
+
+    Private Sub mnuView_Statusbar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Statusbar.Click
+        stbMain.Visible = Not stbMain.Visible
+        mnuView_Statusbar.Checked = stbMain.Visible
+    End Sub
+
 
     Private Sub mnuFile_Save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile_Save.Click
         Try
             ' With no open child, ActiveMdiChild is Nothing and the call below fails; a
-            ' non-frmChild child fails the cast. Both end in the error box.
-            Dim child As frmChild = CType(Me.ActiveMdiChild, frmChild)
+            ' non-frmChild child fails the cast. Both end in the error box. The scanners open
+            ' ScanerDemo's frmChild.
+            Dim child As ScanerDemo.frmChild = CType(Me.ActiveMdiChild, ScanerDemo.frmChild)
             child.SaveToFile()
         Catch ex As Exception
             Common.ErrorBox(Me, ex.Message)

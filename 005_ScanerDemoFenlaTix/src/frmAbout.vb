@@ -1,0 +1,6 @@
+''' <summary>
+''' Help > About: the program's name and what it demonstrates.
+''' </summary>
+Public Class frmAbout
+
+End Class
