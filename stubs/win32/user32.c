@@ -1,0 +1,147 @@
+/* Stand-in for user32.dll: the functions the demos call. IsClipboardFormatAvailable answers from
+ * the X11 CLIPBOARD selection (Mono's WinForms clipboard owns it once the program copies);
+ * DrawText draws into a page DC of the gdi32 stand-in through cairo. */
+#include <math.h>
+#include <stdlib.h>
+#include <string.h>
+#include <X11/Xlib.h>
+#include "gdi_objects.h"
+
+#define DT_CENTER 0x1
+#define DT_RIGHT 0x2
+#define DT_VCENTER 0x4
+#define DT_BOTTOM 0x8
+#define DT_SINGLELINE 0x20
+#define DT_NOCLIP 0x100
+
+static Display *display;
+
+int IsClipboardFormatAvailable(int format)
+{
+    (void)format;                        /* an owner may serve any format; X tells no more without a request */
+    if (!display)
+        display = XOpenDisplay(NULL);
+    if (!display)
+        return 0;
+    return XGetSelectionOwner(display, XInternAtom(display, "CLIPBOARD", False)) != None;
+}
+
+int SetRect(RECT *lprc, int xLeft, int yTop, int xRight, int yBottom)
+{
+    if (!lprc)
+        return 0;
+    lprc->left = xLeft;
+    lprc->top = yTop;
+    lprc->right = xRight;
+    lprc->bottom = yBottom;
+    return 1;
+}
+
+/* Mono passes ANSI strings as UTF-8 and nCount counts characters: the bytes of the first n. */
+static int utf8_bytes(const char *s, int chars)
+{
+    int i = 0;
+    while (chars-- > 0 && s[i]) {
+        i++;
+        while ((s[i] & 0xC0) == 0x80)
+            i++;
+    }
+    return i;
+}
+
+static void set_color(cairo_t *cr, COLORREF c)
+{
+    cairo_set_source_rgb(cr, (c & 0xFF) / 255.0, ((c >> 8) & 0xFF) / 255.0, ((c >> 16) & 0xFF) / 255.0);
+}
+
+/* Selects the DC's font into cairo: a negative lfHeight is the character (em) height, a positive
+ * one the cell height (ascent + descent), 0 the default. */
+static void select_font(cairo_t *cr, const LOGFONTA *lf)
+{
+    cairo_font_extents_t fe;
+    double cell;
+    cairo_select_font_face(cr, lf && lf->lfFaceName[0] ? lf->lfFaceName : "Sans",
+                           lf && lf->lfItalic ? CAIRO_FONT_SLANT_ITALIC : CAIRO_FONT_SLANT_NORMAL,
+                           lf && lf->lfWeight >= 600 ? CAIRO_FONT_WEIGHT_BOLD : CAIRO_FONT_WEIGHT_NORMAL);
+    if (lf && lf->lfHeight < 0) {
+        cairo_set_font_size(cr, -lf->lfHeight);
+        return;
+    }
+    cell = lf && lf->lfHeight > 0 ? lf->lfHeight : 16;
+    cairo_set_font_size(cr, cell);
+    cairo_font_extents(cr, &fe);
+    cairo_set_font_size(cr, cell * cell / (fe.ascent + fe.descent));
+}
+
+int DrawText(int hDC, const char *lpString, int nCount, RECT *lpRect, int uFormat)
+{
+    StubDC *dc = stub_gdi_dc(hDC);
+    cairo_t *cr;
+    cairo_font_extents_t fe;
+    int len, pos, lines, line_height, y;
+    char *text;
+    if (!dc || !lpString || !lpRect)
+        return 0;
+    len = nCount < 0 ? (int)strlen(lpString) : utf8_bytes(lpString, nCount);
+    text = malloc(len + 1);
+    if (!text)
+        return 0;
+    memcpy(text, lpString, len);
+    text[len] = 0;
+
+    cr = dc->cr;
+    cairo_save(cr);
+    if (!(uFormat & DT_NOCLIP)) {
+        cairo_rectangle(cr, lpRect->left, lpRect->top, lpRect->right - lpRect->left, lpRect->bottom - lpRect->top);
+        cairo_clip(cr);
+    }
+    select_font(cr, stub_gdi_font(dc->font));
+    cairo_font_extents(cr, &fe);
+    line_height = (int)ceil(fe.ascent + fe.descent);
+
+    lines = 1;
+    if (!(uFormat & DT_SINGLELINE))
+        for (pos = 0; pos < len; pos++)
+            if (text[pos] == '\n')
+                lines++;
+    y = lpRect->top;
+    if ((uFormat & DT_SINGLELINE) && (uFormat & DT_VCENTER))
+        y = lpRect->top + (lpRect->bottom - lpRect->top - line_height) / 2;
+    else if ((uFormat & DT_SINGLELINE) && (uFormat & DT_BOTTOM))
+        y = lpRect->bottom - line_height;
+
+    for (pos = 0; pos <= len; y += line_height) {
+        char *line = text + pos;
+        int end = pos;
+        cairo_text_extents_t te;
+        double x;
+        if (!(uFormat & DT_SINGLELINE))
+            while (end < len && text[end] != '\n')
+                end++;
+        else
+            end = len;
+        pos = end + 1;
+        if (end > line - text && text[end - 1] == '\r' && !(uFormat & DT_SINGLELINE))
+            end--;
+        text[end] = 0;
+        cairo_text_extents(cr, line, &te);
+        x = lpRect->left;
+        if (uFormat & DT_CENTER)
+            x = lpRect->left + floor((lpRect->right - lpRect->left - te.x_advance) / 2);
+        else if (uFormat & DT_RIGHT)
+            x = lpRect->right - te.x_advance;
+        if (dc->bk_mode == OPAQUE) {
+            set_color(cr, dc->bk_color);
+            cairo_rectangle(cr, x, y, te.x_advance, line_height);
+            cairo_fill(cr);
+        }
+        set_color(cr, dc->text_color);
+        cairo_move_to(cr, x, y + round(fe.ascent));
+        cairo_show_text(cr, line);
+    }
+    cairo_restore(cr);
+    free(text);
+    if (uFormat & (DT_VCENTER | DT_BOTTOM))
+        return y - lpRect->top;
+    return lines * line_height;
+}
