@@ -1,7 +1,7 @@
 // Stand-in for the native AxImages component (which is not on this machine): the pixel store of a
 // page and the error codes, shared by the partial halves of the coclasses in stubs/AxImages.
 // The error layout is severity (bit 31) | facility (bits 16-24) | code (bits 0-15); the ixclib30
-// stand-in formats the same codes (stubs/ixclib30).
+// stand-in formats the same codes (stubs/ixclib30/errors.h, the same numbers: keep the two matching).
 [assembly: System.Runtime.CompilerServices.InternalsVisibleTo("AxInterop.AxImagesLib")]
 
 namespace AxImagesLib

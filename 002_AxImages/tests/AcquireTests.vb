@@ -1,0 +1,125 @@
+Imports Xunit
+
+''' <summary>
+''' File > Acquire via Twain / WIA (the scanner stand-in's page opens through ScanerCallbackFunc),
+''' the File menu's enabling of them, and the error report of a failing component call.
+''' </summary>
+Public Class AcquireTests
+
+    ''' <summary>
+    ''' The scanned page (the device's default: 8.5 x 11 inches at 100 dpi, colour) is the only
+    ''' page: its border line 0.25 inch from the bed's left edge is black and the centre of its
+    ''' colour wheel (4.25, 4 inches) is white.
+    ''' </summary>
+    Private Shared Sub AssertScannedPage(ByVal main As frmMain)
+        Assert.Equal(1, main.tabControl.TabPages.Count)
+        Dim page As AxImagesLib.AxPage = SelectedPage(main)
+        Assert.Equal(850, page.Width)
+        Assert.Equal(1100, page.Height)
+        Assert.Equal(0UI, Pixel(page, 27, 500) And &HFFFFFFUI)
+        Dim centre As UInteger = Pixel(page, 425, 400)
+        For shift As Integer = 0 To 16 Step 8
+            Assert.True(((centre >> shift) And &HFFUI) >= 250UI, "centre pixel " & Hex(centre))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AcquireViaTwain_OpensTheScannedPage()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
+                      main.mnuFile_Twain.PerformClick()
+                      Pump(400)
+                      Assert.False(box.Seen, box.Message)
+                      AssertScannedPage(main)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AcquireViaWia_OpensTheScannedPage()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
+                      main.mnuFile_WIA.PerformClick()
+                      Pump(400)
+                      Assert.False(box.Seen, box.Message)
+                      AssertScannedPage(main)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FileMenu_EnablesAcquireWhenTheScannerLibraryLoads()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      main.mnuFile_Twain.Enabled = False
+                      main.mnuFile_WIA.Enabled = False
+                      main.mnuFile.PerformSelect()
+                      Assert.True(main.mnuFile_Twain.Enabled)
+                      Assert.True(main.mnuFile_WIA.Enabled)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Filter > Matrix with a zero divisor: the dialog refuses it ("Divisor can't be zero") and
+    ''' closes with OK, FilterMatrix fails, and ShowErrorInfo reports the page's LastError as
+    ''' severity [facility] : error text.
+    ''' </summary>
+    <Fact>
+    Public Sub FailingComponentCall_ShowsSeverityFacilityAndErrorText()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      Dim refusal As DialogWatch = Nothing
+                      Dim report As DialogWatch = Nothing
+                      OnDialog(Sub(d)
+                                   Dim dlg As frmMatrix = DirectCast(d, frmMatrix)
+                                   dlg.txtDivisor.Text = "0"
+                                   refusal = OnDialog(Sub(box)
+                                                          report = OnDialog(Sub(errorBox) PressButton(errorBox, "OK"))
+                                                          PressButton(box, "OK")
+                                                      End Sub)
+                                   dlg.btnOK.PerformClick()
+                               End Sub)
+                      main.mnuFilter_Matrix.PerformClick()
+                      Pump(300)
+                      Assert.Equal("Divisor can't be zero", refusal.Message)
+                      Assert.True(report.Seen)
+                      Assert.Equal("Error [Imaging] : Invalid argument", report.Message)
+                      Assert.Equal(&H80010001, SelectedPage(main).LastError)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>ShowErrorInfo's branches for codes the library cannot format.</summary>
+    <Fact>
+    Public Sub ShowErrorInfo_CodesWithoutSeverityOrFacility()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      Dim notOurs As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
+                      frmMain.ShowErrorInfo(main, 5)
+                      Dim unknownFacility As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
+                      frmMain.ShowErrorInfo(main, &H80090001)
+                      Assert.Equal("Not DS Error: 5", notOurs.Message)
+                      Assert.Equal("Unknown facility 9", unknownFacility.Message)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
+End Class
