@@ -63,7 +63,7 @@ Public Class PagesArray
 		End If
 		' The COM reference is released before the list entry goes. An out-of-range index
 		' returns False and changes nothing.
-		System.Runtime.InteropServices.Marshal.ReleaseComObject(DirectCast(m_Pages.Item(index), AxImagesLib.AxPage))
+		If System.Runtime.InteropServices.Marshal.IsComObject(m_Pages.Item(index)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(DirectCast(m_Pages.Item(index), AxImagesLib.AxPage))
 		m_Pages.RemoveAt(index)
 		Del = True
 	End Function
@@ -88,7 +88,7 @@ Public Class PagesArray
 			For i As Integer = 0 To m_Pages.Count - 1
 				' Always index 0, because each RemoveAt shifts the rest down. The count is
 				' fixed when the loop starts.
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Pages(0))
+				If System.Runtime.InteropServices.Marshal.IsComObject(m_Pages(0)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Pages(0))
 				m_Pages.RemoveAt(0)
 			Next
 		End If

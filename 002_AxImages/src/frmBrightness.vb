@@ -157,7 +157,7 @@ Public Class frmBrightness
     btnOK.DialogResult = DialogResult.OK
 
     ' Selection is turned off for 8-bit pages, so their previews always use the whole page.
-    If m_Page.Format = AxImagesLib.AXC_PageFormat.AXCPF_Bits8 Then
+    If m_Page.Format = AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed Then
       axViewer.AllowSelection = False
     End If
 
@@ -184,7 +184,7 @@ Public Class frmBrightness
 
         'Create a page with selected area
         If Not (m_helperPage Is Nothing) Then
-          Marshal.ReleaseComObject(m_helperPage)
+          If Marshal.IsComObject(m_helperPage) Then Marshal.ReleaseComObject(m_helperPage)
         End If
         ' The helper starts as a copy of the current preview, so it must be built before m_Bounded
         ' is released below.
@@ -199,7 +199,7 @@ Public Class frmBrightness
       ' Each preview creates a new page, so the previous one is released here before being
       ' replaced.
       If Not (m_Bounded Is Nothing) Then
-        Marshal.ReleaseComObject(m_Bounded)
+        If Marshal.IsComObject(m_Bounded) Then Marshal.ReleaseComObject(m_Bounded)
         m_Bounded = Nothing
       End If
 

@@ -48,18 +48,18 @@ Public Class frmCreateImage
         m_Height = Convert.ToInt32(upHeight.Value)
 
         Dim nMode As Integer = cmbMode.SelectedIndex
-        m_PageFormat = AXC_PageFormat.AXC_PAGE_FORMAT_RGB
+        m_PageFormat = AXC_PageFormat.AXI_PageFormat_8RGB
         ' Any index outside 0 to 3, including -1 when nothing is selected, keeps this RGB default.
         Select Case nMode
             ' These cases must follow the order of cmbMode.Items in the designer.
             Case 0
-                m_PageFormat = AXC_PageFormat.AXC_PAGE_FORMAT_BILEVEL
+                m_PageFormat = AXC_PageFormat.AXI_PageFormat_1Indexed
             Case 1
-                m_PageFormat = AXC_PageFormat.AXC_PAGE_FORMAT_PALETTE
+                m_PageFormat = AXC_PageFormat.AXI_PageFormat_8Indexed
             Case 2
-                m_PageFormat = AXC_PageFormat.AXC_PAGE_FORMAT_GRAY
+                m_PageFormat = AXC_PageFormat.AXI_PageFormat_8Gray
             Case 3
-                m_PageFormat = AXC_PageFormat.AXC_PAGE_FORMAT_RGB
+                m_PageFormat = AXC_PageFormat.AXI_PageFormat_8RGB
         End Select
     End Sub
 

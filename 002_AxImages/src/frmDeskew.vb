@@ -73,9 +73,9 @@ Public Class frmDeskew
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If rdoFast.Checked Then
-            m_Type = AxImagesLib.AXC_FreeRotate.ROTATE_NOANTIALIAS
+            m_Type = AxImagesLib.AXC_FreeRotate.AXI_FreeRotate_Fast
         Else
-            m_Type = AxImagesLib.AXC_FreeRotate.ROTATE_ANTIALIAS
+            m_Type = AxImagesLib.AXC_FreeRotate.AXI_FreeRotate_Antialiasing
         End If
         If FreeRotate Then
             ' udAngle allows only 0 to 45. Angle stays 0 unless free rotation is on and OK is

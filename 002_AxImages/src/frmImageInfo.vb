@@ -38,17 +38,17 @@ Public Class frmImageInfo
         ' in lblFormat.
         Select Case format
 
-            Case AxImagesLib.AXC_PageFormat.AXC_BLACK
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed
                 lblFormat.Text = "1 bpp indexed"
-            Case AxImagesLib.AXC_PageFormat.AXC_GRAY8_ALPHA
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray
                 lblFormat.Text = "8 bpp alpha gray"
-            Case AxImagesLib.AXC_PageFormat.AXC_GRAY8
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray
                 lblFormat.Text = "8 bpp gray"
-            Case AxImagesLib.AXC_PageFormat.AXC_PAL8
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed
                 lblFormat.Text = "8 bpp indexed"
-            Case AxImagesLib.AXC_PageFormat.AXC_RGB24
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB
                 lblFormat.Text = "8 bpp rgb"
-            Case AxImagesLib.AXC_PageFormat.AXC_RGB32
+            Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB
                 lblFormat.Text = "8 bpp alpha rgb"
         End Select
 

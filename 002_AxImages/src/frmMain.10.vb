@@ -24,27 +24,27 @@ Partial Public Class frmMain
 				' Integer halving from 100 gives 50, then 25, where it stops.
 				If SelectedViewer.CtlScale <> 25 Then SelectedViewer.CtlScale \= 2
 			Case 4 'Scale To Width
-				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_STRETCHWIDTH
+				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_FULLWINDOW
 				' The zoom buttons stay disabled in stretch modes until Actual Size (case 6) turns
 				' them back on.
 				If tlbbtnActualSize.Enabled Then tlbbtnActualSize.Enabled = False
 				If tlbbtnZoomIn.Enabled Then tlbbtnZoomIn.Enabled = False
 				If tlbbtnZoomOut.Enabled Then tlbbtnZoomOut.Enabled = False
 			Case 5 'Scale To Fit
-				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_STRETCHBEST
+				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_FITWINDOW
 				If tlbbtnActualSize.Enabled Then tlbbtnActualSize.Enabled = False
 				If tlbbtnZoomIn.Enabled Then tlbbtnZoomIn.Enabled = False
 				If tlbbtnZoomOut.Enabled Then tlbbtnZoomOut.Enabled = False
 			Case 6 'Actual Size
-				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_NORMAL
+				SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_SCALED
 				SelectedViewer.CtlScale = 100
 				If Not tlbbtnActualSize.Enabled Then tlbbtnActualSize.Enabled = True
 				If Not tlbbtnZoomIn.Enabled Then tlbbtnZoomIn.Enabled = True
 				If Not tlbbtnZoomOut.Enabled Then tlbbtnZoomOut.Enabled = True
-			Case 8 'Center Image
-				SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.SP_UM_CENTER
-			Case 9 'Fit To Window
-				SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.SP_UM_FITTOWND
+			Case 8 'Left-Top Position
+				SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.AXI_LEFTTOP
+			Case 9 'Place image in center
+				SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.AXI_CENTER
 			Case 11 'Horizontal Scroll Bar
 				SelectedViewer.ShowHScroll = Not SelectedViewer.ShowHScroll
 			Case 12 'Vertical Scroll Bar

@@ -42,7 +42,7 @@ Partial Public Class frmMain
 		DoFileOpen()
 	End Sub
 	
-	Private Sub CurrentImage_InProgress(ByVal State As Integer, ByVal Level As Integer)
+	Private Sub CurrentImage_InProgress(ByVal State As Integer, ByVal Level As Integer) Handles m_EmptyImage.InProgress, m_SelectedPage.Fire_InProgress
 		Select Case State
 			Case 1 'AXC_OPS_ENTER
 				EnterWaitState()
@@ -80,7 +80,8 @@ Partial Public Class frmMain
 			Me.tag = 1
 			' The object's own handle is passed as user data so the callback can delete it once
 			' the page is loaded.
-			SXC_SetProc(TwainObj, New Get_Data_Func(AddressOf ScanerCallbackFunc), TwainObj)
+			m_ScanerCallback = New Get_Data_Func(AddressOf ScanerCallbackFunc)
+			SXC_SetProc(TwainObj, m_ScanerCallback, TwainObj)
 			
 			Status = SXC_SelectSourceGUI(TwainObj)
 			If Status Then
@@ -351,7 +352,7 @@ Partial Public Class frmMain
 				Dim i As Integer = st.li.Count()
 				While i > 0
 					Dim pg As AxImagesLib.AxPage = st.li.Item(i - 1)
-					Marshal.ReleaseComObject(pg)
+					If Marshal.IsComObject(pg) Then Marshal.ReleaseComObject(pg)
 					i -= 1
 				End While
 			End If
@@ -385,7 +386,7 @@ Partial Public Class frmMain
 			EnableMenus(True)
 			InitStateArr(0)
 			
-			Marshal.ReleaseComObject(imgMan)
+			If Marshal.IsComObject(imgMan) Then Marshal.ReleaseComObject(imgMan)
 			
 		Catch ex As System.Exception
 			Common.ErrorBox(Me, "Can't open image!")
@@ -411,7 +412,7 @@ Partial Public Class frmMain
 			For i As Integer = 0 To m_Pages.Length - 1
 				_Image.InsertPageCopy(m_Pages.Item(i), -1)
 			Next
-			_Image.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXC_CD_NEWFILE)
+			_Image.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXI_CreationDisposition_Overwrite)
 		Catch ex As System.Exception
 			If bWasError Then
 				Common.ErrorBox(Me, ex.Message)
@@ -428,7 +429,7 @@ Partial Public Class frmMain
 			bWasError = True
 			m_ImageManager.CreateImage(_Image)
 			_Image.InsertPageCopy(SelectedPage, -1)
-			_Image.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXC_CD_NEWFILE)
+			_Image.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXI_CreationDisposition_Overwrite)
 		Catch ex As System.Exception
 			If bWasError Then
 				Common.ErrorBox(Me, ex.Message)
@@ -476,7 +477,7 @@ Partial Public Class frmMain
 		' released and pos moves down by one, so the following add puts pos back on the last
 		' entry.
 		If s.li.Count = MaxStateSize Then
-			Marshal.ReleaseComObject(CType(s.li.Item(0), AxImagesLib.AxPage))
+			If Marshal.IsComObject(s.li.Item(0)) Then Marshal.ReleaseComObject(CType(s.li.Item(0), AxImagesLib.AxPage))
 			s.li.RemoveAt(0)
 			s.pos = s.pos - 1
 		End If
@@ -503,7 +504,7 @@ Partial Public Class frmMain
 		Dim s As State = tabControl.TabPages(index).Tag
 		' The live page is released and replaced by a fresh clone of the snapshot, so editing the
 		' restored page cannot alter the history.
-		Marshal.ReleaseComObject(m_Pages.Item(index))
+		If Marshal.IsComObject(m_Pages.Item(index)) Then Marshal.ReleaseComObject(m_Pages.Item(index))
 		
 		Dim sp As AxImagesLib.AxPage
 		sp = s.li.Item(s.pos)
@@ -708,7 +709,7 @@ Partial Public Class frmMain
 				w = p.Width()
 				h = p.Height()
 			End If
-			p.CopyToClipboard(AxImagesLib.AXC_CopyClipboard.AXC_CB_DIBDATA, x, y, w, h)
+			p.CopyToClipboard(AxImagesLib.AXC_CopyClipboard.AXI_CopyClipboard_DIB, x, y, w, h)
 		Catch Exp As Exception
 			If Not IsImgHavePage() Then
 				Common.ErrorBox(Me, "Can't copy page to clipboard because the image is empty!")

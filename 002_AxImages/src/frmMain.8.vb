@@ -152,17 +152,17 @@ Partial Public Class frmMain
             Next
 
             Select Case .Format
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_1INDEX
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed
                     mnuImage_Convert_1Indexed.Checked = True
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_8INDEX
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed
                     mnuImage_Convert_8Indexed.Checked = True
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_8GRAY
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray
                     mnuImage_Convert_8gray.Checked = True
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_8ALPHAGRAY
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray
                     mnuImage_Convert_8alphaGray.Checked = True
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_8RGB
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB
                     mnuImage_Convert_8rgb.Checked = True
-                Case AxImagesLib.AXC_PageFormat.AXC_PF_8ALPHARGB
+                Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB
                     mnuImage_Convert_8alphaRgb.Checked = True
             End Select
         End With
@@ -187,27 +187,27 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuImage_Convert_1Indexed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_1Indexed.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_1INDEX)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed)
     End Sub
 
     Private Sub mnuImage_Convert_8Indexed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_8Indexed.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_8INDEX)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed)
     End Sub
 
     Private Sub mnuImage_Convert_8gray_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_8gray.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_8GRAY)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray)
     End Sub
 
     Private Sub mnuImage_Convert_8alphaGray_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_8alphaGray.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_8ALPHAGRAY)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray)
     End Sub
 
     Private Sub mnuImage_Convert_8rgb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_8rgb.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_8RGB)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB)
     End Sub
 
     Private Sub mnuImage_Convert_8alphaRgb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImage_Convert_8alphaRgb.Click
-        ConvertTo(AxImagesLib.AXC_PageFormat.AXC_PF_8ALPHARGB)
+        ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB)
     End Sub
 #End Region ' Convert
 
@@ -317,9 +317,9 @@ Partial Public Class frmMain
                     Try
                         ' MASK_COLOR is tried first. The COLOR_8BPP call in the Catch runs only
                         ' when this call throws.
-                        .Deskew(frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.MASK_COLOR)
+                        .Deskew(frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
                     Catch
-                        .Deskew(frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.COLOR_8BPP)
+                        .Deskew(frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
                     End Try
                 End If
                 SaveState()
@@ -375,7 +375,7 @@ Partial Public Class frmMain
             Try
                 ' This is a clockwise quarter turn. The 270 handler uses the counter-clockwise
                 ' constant for the same size of turn.
-                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.ROTATE_90_CW)
+                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.AXI_Rotate_90CW)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -391,7 +391,7 @@ Partial Public Class frmMain
 
         With SelectedPage
             Try
-                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.ROTATE_180)
+                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.AXI_Rotate_180)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -408,7 +408,7 @@ Partial Public Class frmMain
         With SelectedPage
             Try
                 ' A 270-degree turn is done as a single 90-degree counter-clockwise rotation.
-                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.ROTATE_90_CCW)
+                SelectedPage.Rotate(AxImagesLib.AXC_FastRotate.AXI_Rotate_90CCW)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -434,9 +434,9 @@ Partial Public Class frmMain
                 If DialogResult.OK = frm.ShowDialog(Me) Then
                     ' Exception handling seems to be more suitable here
                     Try
-                        SelectedPage.FreeRotate(CDbl(frm.Angle), frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.MASK_COLOR)
+                        SelectedPage.FreeRotate(CDbl(frm.Angle), frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
                     Catch
-                        SelectedPage.FreeRotate(CDbl(frm.Angle), frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.COLOR_8BPP)
+                        SelectedPage.FreeRotate(CDbl(frm.Angle), frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
                     End Try
                     ' Here the state is saved only when the dialog returns OK and the rotation
                     ' succeeded.
@@ -540,7 +540,7 @@ Partial Public Class frmMain
 
         With SelectedPage
             Try
-                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.XFORM_CH_BGR)
+                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2BGR)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -557,7 +557,7 @@ Partial Public Class frmMain
 
         With SelectedPage
             Try
-                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.XFORM_CH_BRG)
+                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2BRG)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -573,7 +573,7 @@ Partial Public Class frmMain
 
         With SelectedPage
             Try
-                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.XFORM_CH_GBR)
+                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2GBR)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -588,7 +588,7 @@ Partial Public Class frmMain
 
         With SelectedPage
             Try
-                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.XFORM_CH_GRB)
+                SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2GRB)
                 SaveState()
             Catch ex As Exception
                 ShowErrorInfo(ex)
@@ -625,39 +625,39 @@ Partial Public Class frmMain
 
     ' Str.filters standard
     Private Sub mnuFilter_Smooth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_Smooth.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_SMOOTH)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Smooth)
     End Sub
 
     Private Sub mnuFilter_GaussianBlur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_GaussianBlur.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_GAUSSIAN_BLUR)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Gaussian_Blur)
     End Sub
 
     Private Sub mnuFilter_Sharpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_Sharpen.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_SHARPEN)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Sharpen)
     End Sub
 
     Private Sub mnuFilter_MeanRemoval_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_MeanRemoval.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_MEAN_REMOVAL)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Mean_Removal)
     End Sub
 
     Private Sub mnuFilter_EmbossLaplascian_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_EmbossLaplascian.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_EMBOSS_LAPLASCIAN)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Laplascian)
     End Sub
 
     Private Sub mnuFilter_EmbossHorzVertical_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_EmbossHorzVertical.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_EMBOSS_HORZ_VERT)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Horz_Vertical)
     End Sub
 
     Private Sub mnuFilter_EmbossAllDirect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_EmbossAllDirect.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_EMBOSS_ALL_DIRECT)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_All_Directions)
     End Sub
 
     Private Sub mnuFilter_EmbossLossy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_EmbossLossy.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_EMBOSS_LOSSY)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Lossy)
     End Sub
 
     Private Sub mnuFilter_EdgeDetect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilter_EdgeDetect.Click
-        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXC_SMF_EDGE_DETECT)
+        DoStdFilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Edge_Detect)
     End Sub
 
     ' mosaic filter
@@ -675,9 +675,9 @@ Partial Public Class frmMain
                 ' The dialog's extended option selects MOSAIC_TYPE_EXTENDED. Otherwise
                 ' MOSAIC_TYPE_OLD is used.
                 If frm.IsExtendedFilter Then
-                    mt = AxImagesLib.AXC_MosaicType.MOSAIC_TYPE_EXTENDED
+                    mt = AxImagesLib.AXC_MosaicType.AXI_MosaicType_Average
                 Else
-                    mt = AxImagesLib.AXC_MosaicType.MOSAIC_TYPE_OLD
+                    mt = AxImagesLib.AXC_MosaicType.AXI_MosaicType_Simple
                 End If
                 ' The Width and Height of XYAmounts are passed as the horizontal and vertical
                 ' amounts.
@@ -701,7 +701,7 @@ Partial Public Class frmMain
                 With SelectedPage
                     ' The rectangle spans the whole page from the origin to Width and Height.
                     ' Noise uses MULTIPLE_SEEDS no matter what the dialog holds.
-                    .FilterNoise(0, 0, .Width, .Height, frm.Noise, AxImagesLib.AXC_NoiseType.MULTIPLE_SEEDS)
+                    .FilterNoise(0, 0, .Width, .Height, frm.Noise, AxImagesLib.AXC_NoiseType.AXI_NoiseType_Simple)
                     SaveState()
                 End With
             End If
@@ -724,9 +724,9 @@ Partial Public Class frmMain
                     ' The alpha channel is processed only when the user asks for it. Otherwise
                     ' COLOR_NONE is passed.
                     If frm.IsProcessAlphaChannel Then
-                        flags = AxImagesLib.AXC_ColorFlags.ALPHA
+                        flags = AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha
                     Else
-                        flags = AxImagesLib.AXC_ColorFlags.COLOR_NONE
+                        flags = 0
                     End If
                     .FilterDustScratch(frm.Radius, frm.Threshold, flags)
                     SaveState()
@@ -750,9 +750,9 @@ Partial Public Class frmMain
                     Dim flags As AxImagesLib.AXC_ColorFlags
                     ' COLOR_NONE is the default and is replaced by ALPHA only when the dialog
                     ' requests alpha processing.
-                    flags = AxImagesLib.AXC_ColorFlags.COLOR_NONE
+                    flags = 0
                     If frm.IsProcessAlphaChannel Then
-                        flags = AxImagesLib.AXC_ColorFlags.ALPHA
+                        flags = AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha
                     End If
                     .FilterMedian(frm.Radius, flags)
                     SaveState()

@@ -1,8 +1,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Const MaxStateSize As Integer = &HA
-
     ''' <summary>
     ''' This applies the same lookup table to the red, green and blue channels over the selection,
     ''' or over the whole page when nothing is selected.
@@ -205,9 +203,9 @@ Partial Public Class frmMain
             ' entries, i runs 0 to 127. An odd middle entry stays in place, and a size of 0 makes
             ' the loop run no times.
             For i = 0 To p_size \ 2 - 1
-                c = page.PaletteItem(i)
-                page.PaletteItem(i) = page.PaletteItem(p_size - 1 - i)
-                SelectedPage.PaletteItem(p_size - 1 - i) = c
+                c = page.get_PaletteItem(i)
+                page.set_PaletteItem(i, page.get_PaletteItem(p_size - 1 - i))
+                SelectedPage.set_PaletteItem(p_size - 1 - i, c)
             Next
             SelectedViewer.Redraw()
             SaveState()
@@ -441,58 +439,58 @@ Partial Public Class frmMain
 
     Private Sub mnuTest_BFC_Normal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Normal.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Normal)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Normal)
     End Sub
 
 
     Private Sub mnuTest_BFC_Multiply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Multiply.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Multiply)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Multiply)
     End Sub
 
     Private Sub mnuTest_BFC_Screen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Screen.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Screen)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Screen)
     End Sub
 
     Private Sub mnuTest_BFC_Darken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Darken.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Darken)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Darken)
     End Sub
 
     Private Sub mnuTest_BFC_ColorDodge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_ColorDodge.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_ColorDodge)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_ColorDodge)
     End Sub
 
     Private Sub mnuTest_BFC_ColorBurn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_ColorBurn.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_ColorBurn)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_ColorBurn)
     End Sub
 
     Private Sub mnuTest_BFC_Exclusion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Exclusion.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Exclusion)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Exclusion)
     End Sub
 
     Private Sub mnuTest_BFC_Overlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_Overlay.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_Overlay)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Overlay)
     End Sub
 
     Private Sub mnuTest_BFC_HardLite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_HardLite.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_HardLight)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_HardLight)
     End Sub
 
     Private Sub mnuTest_BFC_SoftLite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_SoftLite.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_SoftLight)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_SoftLight)
     End Sub
 
     Private Sub mnuTest_BFC_XOR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuTest_BFC_XOR.Click
-        BlendFromClip(AxImagesLib.AXC_BlendMode.bm_XOR)
+        BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_XOR)
     End Sub
 
     Private Sub mnuTest_FillColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -658,7 +656,8 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub mnuTest_HBITMAP_Op_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuTest_HBITMAP_Op_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuTest_HBITMAP_Op.Click
         If Not IsImgHavePage() Then
             Common.ErrorBox(Me, "Empty Image")
             Return
@@ -683,12 +682,12 @@ Partial Public Class frmMain
             End If
 
             Dim hbm As Integer
-            hbm = page.HBitmap(left, top, width, height)
+            hbm = page.get_HBitmap(left, top, width, height, 0, 0)
 
             ' The viewer is unbound before its page is recreated from the bitmap, and bound again
             ' afterwards. No state is saved for this operation.
             SelectedViewer.UnbindPage()
-            m_ImageManager.CreatePageFromHBitmap(page, hbm)
+            m_ImageManager.CreatePageFromHBitmap(page, hbm, 0)
             SelectedViewer.BindToPage(page)
 
             SelectedViewer.Redraw()

@@ -116,8 +116,8 @@ Partial Public Class frmMain
     ''' and sz gives the number of bytes it holds for the formatted text.
     ''' </summary>
     Public Declare Function IXC_Err_FormatSeverity Lib "ixclib30.dll" Alias "IMG_Err_FormatSeverity" (ByVal errorcode As Integer, ByVal str As Byte(), ByVal sz As Integer) As Integer
-    Public Declare Function IXC_Err_FormatFacility Lib "ixclib30.dll " Alias "IMG_Err_FormatFacility" (ByVal errorcode As Integer, ByVal str As Byte(), ByVal sz As Integer) As Integer
-    Public Declare Function IXC_Err_FormatErrorCode Lib "ixclib30.dll " Alias "IMG_Err_FormatErrorCode" (ByVal errorcode As Integer, ByVal str As Byte(), ByVal sz As Integer) As Integer
+    Public Declare Function IXC_Err_FormatFacility Lib "ixclib30.dll" Alias "IMG_Err_FormatFacility" (ByVal errorcode As Integer, ByVal str As Byte(), ByVal sz As Integer) As Integer
+    Public Declare Function IXC_Err_FormatErrorCode Lib "ixclib30.dll" Alias "IMG_Err_FormatErrorCode" (ByVal errorcode As Integer, ByVal str As Byte(), ByVal sz As Integer) As Integer
 
 #End Region
 
@@ -139,6 +139,10 @@ Partial Public Class frmMain
     Private m_FreeRotateData As FreeRotateData
     Private m_ScaleData As ScaleData
     Private m_ShearData As ShearData
+    ''' <summary>
+    ''' The callback given to SXC_SetProc, kept here so that it lives as long as the TWAIN object.
+    ''' </summary>
+    Private m_ScanerCallback As Get_Data_Func
 
 #End Region
 

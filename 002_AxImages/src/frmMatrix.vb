@@ -84,12 +84,12 @@ Public Class frmMatrix
     ''' </summary>
     Private Sub ShowPreview()
         If m_Bounded IsNot Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(m_Bounded)
+            If Runtime.InteropServices.Marshal.IsComObject(m_Bounded) Then Runtime.InteropServices.Marshal.ReleaseComObject(m_Bounded)
             m_Bounded = Nothing
         End If
 
         Dim page As AxImagesLib.AxPage = Nothing
-        ' If Clone or MatrixFilter throws, m_Bounded stays Nothing, so the next preview has
+        ' If Clone or FilterMatrix throws, m_Bounded stays Nothing, so the next preview has
         ' nothing to release.
         Try
             'change it to COM function
@@ -100,7 +100,7 @@ Public Class frmMatrix
             GetDataInfo()
 
             'the result page has a different size after method call
-            CObj(page).MatrixFilter(Dimention, Divisor, BaseOffset, CoeffMatrix, 0)
+            CObj(page).FilterMatrix(Dimention, Divisor, BaseOffset, CoeffMatrix, 0)
             'rebind resized 
             preview.BindToPage(page)
             m_Bounded = page

@@ -62,7 +62,7 @@ Public Class frmShear
 	Private Sub frmShear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Me.rdoFast.Checked = True
 		Me.radioButton1.Checked = True
-		Me.m_Type = AXC_Shear.axShear
+		Me.m_Type = AXC_Shear.AXI_Shear_Fast
 	End Sub
 
 	Private Sub ShowPreview()
@@ -71,7 +71,7 @@ Public Class frmShear
 			' The previous preview page is released before a new one is bound, so only one
 			' preview copy is held.
 			If Not m_Bounded Is Nothing Then
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Bounded)
+				If System.Runtime.InteropServices.Marshal.IsComObject(m_Bounded) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Bounded)
 				m_Bounded = Nothing
 			End If
 
@@ -87,11 +87,11 @@ Public Class frmShear
 			Try
 				' The direction flag passed is the negation of m_bHor, while IsHorizontal
 				' reports m_bHor unchanged.
-				Call page.Shear(Me.m_Angle, Not Me.m_bHor, color, m_Type, AXC_ColorFlags.axc_c_CopyColorFlags)
-				m_ColorFlags = AXC_ColorFlags.axc_c_CopyColorFlags
+				Call page.Shear(Me.m_Angle, Not Me.m_bHor, color, m_Type, AXC_ColorFlags.AXI_Color_AddColor)
+				m_ColorFlags = AXC_ColorFlags.AXI_Color_AddColor
 			Catch
-				Call page.Shear(Me.m_Angle, Not Me.m_bHor, color, m_Type, AXC_ColorFlags.axc_c_ConvertColorFlags)
-				m_ColorFlags = AXC_ColorFlags.axc_c_ConvertColorFlags
+				Call page.Shear(Me.m_Angle, Not Me.m_bHor, color, m_Type, AXC_ColorFlags.AXI_Color_Nearest)
+				m_ColorFlags = AXC_ColorFlags.AXI_Color_Nearest
 			End Try
 
 			preview.BindToPage(page)
@@ -112,11 +112,11 @@ Public Class frmShear
 	End Sub
 
 	Private Sub rdoFast_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoFast.CheckedChanged
-		m_Type = AXC_Shear.axShear
+		m_Type = AXC_Shear.AXI_Shear_Fast
 	End Sub
 
 	Private Sub rdoAntialias_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoAntialias.CheckedChanged
-		m_Type = AXC_Shear.axShear_Antialias
+		m_Type = AXC_Shear.AXI_Shear_Antialiasing
 	End Sub
 
 	Private Sub radioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioButton1.CheckedChanged
