@@ -16,9 +16,13 @@ if [ -z "$tests" ]; then echo "no test assemblies yet"; exit 0; fi
 export MONO_IOMAP=all
 cd bin
 set +e
-mono "$runner" $(basename -a $tests) -noshadow -parallel none | tee /tmp/xunit-$$.log
-rc=${PIPESTATUS[0]}
-# The runner's summary as the plain "N passed, N failed" line.
+# One mono process per test assembly: Mono's WinForms does not survive a second assembly's forms in one process.
+rc=0
+for t in $tests; do
+    mono "$runner" "$(basename "$t")" -noshadow -parallel none | tee -a /tmp/xunit-$$.log
+    [ "${PIPESTATUS[0]}" = 0 ] || rc=1
+done
+# The runners' summaries as one plain "N passed, N failed" line.
 grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' /tmp/xunit-$$.log | tr -dc '0-9 \n' \
     | awk '{ t+=$1; e+=$2; f+=$3; s+=$4 } END { printf "%d passed, %d failed, %d skipped\n", t-e-f-s, e+f, s }'
 rm -f /tmp/xunit-$$.log
