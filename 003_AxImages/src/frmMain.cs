@@ -1583,7 +1583,7 @@ namespace AxImages
 			{
 				// The dropped snapshot is a COM page this list owns, so it is released here rather
 				// than left for the finalizer.
-				Marshal.ReleaseComObject((AxImagesLib.AxPage)state.li[0]);
+				if (Marshal.IsComObject(state.li[0])) Marshal.ReleaseComObject((AxImagesLib.AxPage)state.li[0]);
 				state.li.RemoveAt(0);
 				state.pos--;
 			}
@@ -1613,7 +1613,7 @@ namespace AxImages
 			State state = (State)tabControl.TabPages[ind].Tag;
 
 			// release last page
-			Marshal.ReleaseComObject(m_Pages[ind]);
+			if (Marshal.IsComObject(m_Pages[ind])) Marshal.ReleaseComObject(m_Pages[ind]);
 
 			// get from the internal array
 			AxImagesLib.AxPage src = (AxImagesLib.AxPage)state.li[state.pos];
@@ -1685,7 +1685,7 @@ namespace AxImages
 			m_ImageManager.UnlockDemo("YOUR-UNLOCK-KEY","YOUR-UNLOCK-CODE");
 			// The form starts with a blank 300×200 RGB page so the viewer, menus and undo history
 			// all exist from the first paint.
-			CreateNewImage(300, 200, AxImagesLib.AXC_PageFormat.PF_8_RGB, 0xCCCCCC);
+			CreateNewImage(300, 200, AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB, 0xCCCCCC);
 			m_CPBuffer.method = CP_Method.CP_None;
 			m_CPBuffer.page = null;
  			LeaveWaitState();
@@ -1771,7 +1771,7 @@ namespace AxImages
 				img.InsertPageCopy(SelectedPage, -1);
 
 				// save
-				img.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.CD_CREATE_ALWAYS);
+				img.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXI_CreationDisposition_Overwrite);
 			} 
 			catch (Exception ex)
 			{ 
@@ -1807,7 +1807,7 @@ namespace AxImages
 				}
 
 				// save image
-				img.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.CD_CREATE_ALWAYS);
+				img.Save(AxSaveDialog.PathName, AxImagesLib.AXC_CreationDisposition.AXI_CreationDisposition_Overwrite);
 			} 
 			catch (Exception ex) 
 			{ 
@@ -1922,7 +1922,7 @@ namespace AxImages
 				// effect there. Mode 6 resets the scale to 100 and re-enables them.
 				case 4:
 				{
-					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_ONLYSMALL;
+					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_FULLWINDOW;
 					if (tlbbtnActualSize.Enabled) tlbbtnActualSize.Enabled = false;
 					if (tlbbtnZoomIn.Enabled) tlbbtnZoomIn.Enabled = false;
 					if (tlbbtnZoomOut.Enabled) tlbbtnZoomOut.Enabled = false;
@@ -1930,7 +1930,7 @@ namespace AxImages
 				}
 				case 5:
 				{
-					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_NOSTRECH;
+					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_FITWINDOW;
 					if (tlbbtnActualSize.Enabled) tlbbtnActualSize.Enabled = false;
 					if (tlbbtnZoomIn.Enabled) tlbbtnZoomIn.Enabled = false;
 					if (tlbbtnZoomOut.Enabled) tlbbtnZoomOut.Enabled = false;
@@ -1938,7 +1938,7 @@ namespace AxImages
 				}
 				case 6:
 				{
-					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.ST_ALWAYSSTRECH;
+					SelectedViewer.StretchStyle = AxImagesLib.tagSTRETCHSTYLE.AXI_SCALED;
 					SelectedViewer.CtlScale = 100;
 					if (!tlbbtnActualSize.Enabled) tlbbtnActualSize.Enabled = true;
 					if (!tlbbtnZoomIn.Enabled) tlbbtnZoomIn.Enabled = true;
@@ -1947,12 +1947,12 @@ namespace AxImages
 				}
 				case 8:
 				{
-					SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.SP_LEFT_TOP;
+					SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.AXI_LEFTTOP;
 					break;
 				}
 				case 9:
 				{
-					SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.SP_CENTER;
+					SelectedViewer.Position = AxImagesLib.tagSMALLPOSITION.AXI_CENTER;
 					break;
 				}
 				case 11:
@@ -2098,7 +2098,7 @@ namespace AxImages
 					while (j > 0) 
 					{
 						AxImagesLib.AxPage p = (AxImagesLib.AxPage)state.li[j-1];
-						Marshal.ReleaseComObject(p);
+						if (Marshal.IsComObject(p)) Marshal.ReleaseComObject(p);
 						j--;
 					}
 				}
@@ -2142,7 +2142,7 @@ namespace AxImages
 				RemoveProgressFromImage(img);
 
 				// don't forget to release image
-				Marshal.ReleaseComObject(img);
+				if (Marshal.IsComObject(img)) Marshal.ReleaseComObject(img);
 
 				// create viewers
 				CreateViewers();
@@ -2151,7 +2151,7 @@ namespace AxImages
 				// create position in temp array
 				InitStateArr(0);
 
-				Marshal.ReleaseComObject(imgMgr);
+				if (Marshal.IsComObject(imgMgr)) Marshal.ReleaseComObject(imgMgr);
 			}
 			catch (Exception) 
 			{
@@ -2371,6 +2371,29 @@ namespace AxImages
 			}
 		}
 
+		// Hooks Image_InProgress to the page's progress event; a page is hooked once.
+		private void AddProgressToPage(AxImagesLib.AxPage page)
+		{
+			page.Fire_InProgress -= new AxImagesLib._IAxPageEvents_Fire_InProgressEventHandler(Image_InProgress);
+			page.Fire_InProgress += new AxImagesLib._IAxPageEvents_Fire_InProgressEventHandler(Image_InProgress);
+		}
+
+		private void AddProgressToPages()
+		{
+			for (int i=0; i<m_Pages.Length; i++)
+				AddProgressToPage(m_Pages[i]);
+		}
+
+		private void AddProgressToImage(AxImagesLib.AxImage img)
+		{
+			img.InProgress += new AxImagesLib._IAxImageEvents_InProgressEventHandler(Image_InProgress);
+		}
+
+		private void RemoveProgressFromImage(AxImagesLib.AxImage img)
+		{
+			img.InProgress -= new AxImagesLib._IAxImageEvents_InProgressEventHandler(Image_InProgress);
+		}
+
 		#region Image Viewer Options
 		private void mnuFile_SavePage_Click(object sender, System.EventArgs e)
 		{
@@ -2520,6 +2543,8 @@ namespace AxImages
 					m_CPBuffer.method = CP_Method.CP_Cut;
 				}
 				m_Pages.Del(ind);
+				// Mono: with the focus inside the removed tab, the tab control would read a tab that is gone.
+				tabControl.Select();
 				tabControl.TabPages.RemoveAt(ind);
 				RenameTabs();
 			} 
@@ -2595,7 +2620,7 @@ namespace AxImages
 					w = p.Width;
 					h = p.Height;
 				}
-				p.CopyToClipboard (AxImagesLib.AXC_CopyClipboard.CC_DIB, x, y, w, h);
+				p.CopyToClipboard (AxImagesLib.AXC_CopyClipboard.AXI_CopyClipboard_DIB, x, y, w, h);
 			} 
 			catch (Exception ex) 
 			{
@@ -2866,32 +2891,32 @@ namespace AxImages
 			// Formats not listed leave every item unchecked.
 			switch (s.Format) 
 			{
-				case AxImagesLib.AXC_PageFormat.PF_1_INDEXED:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed:
 				{
 					mnuImage_Convert_1Indexed.Checked = true;
 					break;
 				}
-				case AxImagesLib.AXC_PageFormat.PF_8_INDEXED:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed:
 				{
 					mnuImage_Convert_8Indexed.Checked = true;
 					break;
 				}
-				case AxImagesLib.AXC_PageFormat.PF_8_GRAY:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray:
 				{
 					mnuImage_Convert_8gray.Checked = true;
 					break;
 				}
-				case AxImagesLib.AXC_PageFormat.PF_8_ALPHAGRAY:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray:
 				{
 					mnuImage_Convert_8alphaGray.Checked = true;
 					break;
 				}
-				case AxImagesLib.AXC_PageFormat.PF_8_RGB:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB:
 				{
 					mnuImage_Convert_8rgb.Checked = true;
 					break;
 				}
-				case AxImagesLib.AXC_PageFormat.PF_8_ALPHARGB:
+				case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB:
 				{
 					mnuImage_Convert_8alphaRgb.Checked = true;
 					break;
@@ -2921,32 +2946,32 @@ namespace AxImages
 
 		private void mnuImage_Convert_1Indexed_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_1_INDEXED);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed);
 		}
 
 		private void mnuImage_Convert_8Indexed_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_8_INDEXED);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed);
 		}
 
 		private void mnuImage_Convert_8gray_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_8_GRAY);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray);
 		}
 
 		private void mnuImage_Convert_8alphaGray_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_8_ALPHAGRAY);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray);
 		}
 
 		private void mnuImage_Convert_8rgb_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_8_RGB);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB);
 		}
 
 		private void mnuImage_Convert_8alphaRgb_Click(object sender, System.EventArgs e)
 		{
-			ConvertTo(AxImagesLib.AXC_PageFormat.PF_8_ALPHARGB);
+			ConvertTo(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB);
 		}
 
 		private void mnuImage_Crop_Click(object sender, System.EventArgs e)
@@ -2969,8 +2994,8 @@ namespace AxImages
 					return;
 				}
 
-				// crop
-				SelectedPage.Crop(x, y, w, h);
+				// crop: GetSelRect gives the right and bottom edges, Crop takes the size
+				SelectedPage.Crop(x, y, w - x, h - y);
 				SelectedViewer.SetSelRect(0, 0, 0, 0);
 				SaveState();
 			} 
@@ -2995,7 +3020,7 @@ namespace AxImages
 				frmScale dlg = new frmScale(new System.Drawing.Size(s.Width, s.Height), m_ScaleData);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					s.Scale(dlg.GetNewWidth(), dlg.GetNewHeight(), dlg.GetMethod());
+					s.Scale(dlg.NewWidth, dlg.NewHeight, dlg.Method);
 					SaveState();
 				}
 			} 
@@ -3022,7 +3047,7 @@ namespace AxImages
 				{
 					// The dialog reports horizontal, while Shear takes the opposite flag, hence
 					// the negation.
-					s.Shear(dlg.GetAngle(), !dlg.IsHorizontal(), dlg.GetColor(), dlg.GetShearType(), dlg.GetColorFlags());
+					s.Shear(dlg.Angle, !dlg.IsHorizontal, dlg.GetColor, dlg.ShearType, dlg.GetColorFlags);
 					SaveState();
 				}
 			} 
@@ -3052,11 +3077,11 @@ namespace AxImages
 					// used by the rotate, place, tile, blend and fill operations below.
 					try
 					{
-						s.Deskew(dlg.BgColor, dlg.RotateType, AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+						s.Deskew(dlg.BgColor, dlg.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 					}
 					catch
 					{
-						s.Deskew(dlg.BgColor, dlg.RotateType, AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+						s.Deskew(dlg.BgColor, dlg.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 					}
 
 					SaveState();
@@ -3119,7 +3144,7 @@ namespace AxImages
 			// rotate
 			try 
 			{
-				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.FR_90_CW);
+				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.AXI_Rotate_90CW);
 				SaveState ();
 			} 
 			catch (Exception ex) 
@@ -3139,7 +3164,7 @@ namespace AxImages
 			// rotate
 			try 
 			{
-				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.FR_180);
+				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.AXI_Rotate_180);
 				SaveState ();
 			} 
 			catch (Exception ex) 
@@ -3159,7 +3184,7 @@ namespace AxImages
 			// rotate
 			try 
 			{
-				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.FR_90_CCW);
+				SelectedPage.Rotate (AxImagesLib.AXC_FastRotate.AXI_Rotate_90CCW);
 				SaveState ();
 			} 
 			catch (Exception ex) 
@@ -3185,11 +3210,11 @@ namespace AxImages
 				{
 					try
 					{
-						SelectedPage.FreeRotate(dlg.Angle, dlg.BgColor, dlg.RotateType, (int)AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+						SelectedPage.FreeRotate(dlg.Angle, dlg.BgColor, dlg.RotateType, (int)AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 					}
 					catch
 					{
-						SelectedPage.FreeRotate(dlg.Angle, dlg.BgColor, dlg.RotateType, (int)AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+						SelectedPage.FreeRotate(dlg.Angle, dlg.BgColor, dlg.RotateType, (int)AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 					}
 					SaveState();
 				}
@@ -3314,7 +3339,7 @@ namespace AxImages
 			// operation
 			try 
 			{
-				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.SC_BGR);
+				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2BGR);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3334,7 +3359,7 @@ namespace AxImages
 			// operation
 			try 
 			{
-				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.SC_BRG);
+				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2BRG);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3354,7 +3379,7 @@ namespace AxImages
 			// operation
 			try 
 			{
-				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.SC_GBR);
+				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2GBR);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3374,7 +3399,7 @@ namespace AxImages
 			// operation
 			try 
 			{
-				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.SC_GRB);
+				SelectedPage.SwapChannels(AxImagesLib.AXC_SwapChannels.AXI_SwapChannels_RGB2GRB);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3403,7 +3428,7 @@ namespace AxImages
 			AxImagesLib.AxPage s = SelectedPage;
 			try 
 			{
-				s.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_SMOOTH);
+				s.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Smooth);
 				SaveState();
 			} 
 			catch (Exception) 
@@ -3423,7 +3448,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_GAUSSIAN_BLUR);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Gaussian_Blur);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3443,7 +3468,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_SHARPEN);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Sharpen);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3463,7 +3488,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_MEAN_REMOVAL);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Mean_Removal);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3483,7 +3508,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_EMBOSS_LAPLASCIAN);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Laplascian);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3503,7 +3528,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_EMBOSS_HORIZONTAL);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Horz_Vertical);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3523,7 +3548,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_EMBOS_ALLDIRECTION);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_All_Directions);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3543,7 +3568,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_EMBOSS_LOSSY);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Emboss_Lossy);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3563,7 +3588,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.SM_EDGE_DETECT);
+				SelectedPage.StdMatrixfilter(AxImagesLib.AXC_StandartMatrixfilters.AXI_DI_FILTER_Edge_Detect);
 				SaveState();
 			} 
 			catch (Exception ex) 
@@ -3583,13 +3608,13 @@ namespace AxImages
 			// filter
 			try 
 			{
-				frmMosaic dlg = new frmMosaic(m_MosaicData);
+				frmMosaic dlg = new frmMosaic();
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					System.Drawing.Size dims = dlg.GetXYAmounts();
-					bool blend = dlg.IsExtendedFilter();
+					System.Drawing.Size dims = dlg.XYAmounts;
+					bool blend = dlg.IsExtendedFilter;
 					SelectedPage.FilterMosaic(dims.Width, dims.Height, 
-						blend ? AxImagesLib.AXC_MosaicType.MT_BLEND : AxImagesLib.AXC_MosaicType.MT_REGULAR);
+						blend ? AxImagesLib.AXC_MosaicType.AXI_MosaicType_Average : AxImagesLib.AXC_MosaicType.AXI_MosaicType_Simple);
 					SaveState();
 				}
 			} 
@@ -3614,7 +3639,7 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					s.FilterNoise(0, 0, s.Width, s.Height, dlg.GetNoise(), AxImagesLib.AXC_NoiseType.NT_GAUSSIAN);
+					s.FilterNoise(0, 0, s.Width, s.Height, dlg.Noise, AxImagesLib.AXC_NoiseType.AXI_NoiseType_Simple);
 					SaveState();
 				}
 			} 
@@ -3639,9 +3664,9 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					bool ProcessAlpha = dlg.IsProcessAlphaChannel();
+					bool ProcessAlpha = dlg.IsProcessAlphaChannel;
 					// 4 selects alpha-channel processing. 0 leaves alpha untouched.
-					s.FilterDustScratch(dlg.GetRadius(), dlg.GetThreshold(), ProcessAlpha ? 4 : 0);
+					s.FilterDustScratch(dlg.Radius, dlg.Threshold, ProcessAlpha ? 4 : 0);
 					SaveState();
 				}
 			} 
@@ -3666,8 +3691,8 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					bool ProcessAlpha = dlg.IsProcessAlphaChannel();
-					s.FilterMedian(dlg.GetRadius(), ProcessAlpha ? 4 : 0);
+					bool ProcessAlpha = dlg.IsProcessAlphaChannel;
+					s.FilterMedian(dlg.Radius, ProcessAlpha ? 4 : 0);
 					SaveState();
 				}
 			} 
@@ -3710,10 +3735,10 @@ namespace AxImages
 			{
 				// filter
 				p = SelectedPage;
-				frmCustomFilter dlg = new frmCustomFilter(p);
+				frmMatrix dlg = new frmMatrix(p);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					p.FilterMatrix(dlg.GetDimention(), dlg.GetDivisor(), dlg.GetBaseOffset(), dlg.GetCoeffMatrix(), 0);		
+					p.FilterMatrix(dlg.Dimention, dlg.Divisor, dlg.BaseOffset, dlg.CoeffMatrix, 0);		
 					SaveState();
 				}
 			} 
@@ -3793,7 +3818,7 @@ namespace AxImages
 					for (i=0; i<s.Width/2; i++) 
 					{
 						s.GetPixel (s.Width - i - 1, j, out c);
-						s.SetPixel (i, j, c, AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+						s.SetPixel (i, j, c, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 					}
 					v.Redraw();
 					EnterWaitState2 (j * 100 / s.Height);
@@ -3877,8 +3902,8 @@ namespace AxImages
 				EnterWaitState();
 				// Pages outside the indexed and gray range are converted to 8-bit indexed first,
 				// so a palette exists to work on.
-				if (s.Format < AxImagesLib.AXC_PageFormat.PF_1_INDEXED || s.Format > AxImagesLib.AXC_PageFormat.PF_8_ALPHAGRAY)
-					s.ConvertToFormat(AxImagesLib.AXC_PageFormat.PF_8_INDEXED);
+				if (s.Format < AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed || s.Format > AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray)
+					s.ConvertToFormat(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed);
 				uint c;
 				int max_i = s.PaletteSize;
 				// Reverses the palette order by swapping entry i with entry max_i-1-i. With 256
@@ -3916,8 +3941,8 @@ namespace AxImages
 			{
 				s = SelectedPage;
 				EnterWaitState();
-				if (s.Format < AxImagesLib.AXC_PageFormat.PF_1_INDEXED || s.Format > AxImagesLib.AXC_PageFormat.PF_8_ALPHAGRAY)
-					s.ConvertToFormat(AxImagesLib.AXC_PageFormat.PF_8_INDEXED);
+				if (s.Format < AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed || s.Format > AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray)
+					s.ConvertToFormat(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed);
 				int[] palette = (int[])s.Palette;
 				uint c;
 				// Starting at 1 and swapping with Length-i mirrors entries 1..Length-1 and leaves
@@ -4002,11 +4027,11 @@ namespace AxImages
 				}
 				try
 				{
-					s.Place(p, x, y, w, h, 0, 0, AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+					s.Place(p, x, y, w, h, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 				}
 				catch
 				{
-					s.Place(p, x, y, w, h, 0, 0, AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+					s.Place(p, x, y, w, h, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 				}
 				SelectedViewer.Redraw();
 				SaveState();
@@ -4037,6 +4062,11 @@ namespace AxImages
 			{
 				AxImagesLib.AxPage r = null;
 				m_ImageManager.PageFromClipboard(out r, 0);
+				mnuTest_PlaceFromClip.Enabled = mnuTest_TileFromClip.Enabled = mnuTest_CopyChannel.Enabled = true;
+				foreach (MenuItem mi in mnuTest_BlenFromClip.MenuItems) 
+				{
+					mi.Enabled = true;
+				}
 			}
 		}
 
@@ -4067,11 +4097,11 @@ namespace AxImages
 				int src_w = w - x, src_h = h - y;
 				try
 				{
-					s.Tile(t, x, y, w, h, 0, 0, src_w, src_h, 0, 0, AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+					s.Tile(t, x, y, w, h, 0, 0, src_w, src_h, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 				}
 				catch
 				{
-					s.Tile(t, x, y, w, h, 0, 0, src_w, src_h, 0, 0, AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+					s.Tile(t, x, y, w, h, 0, 0, src_w, src_h, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 				}
 				SelectedViewer.Redraw();
 				SaveState();
@@ -4110,11 +4140,11 @@ namespace AxImages
 				}
 				try
 				{
-					s.Blend(t, x, y, w, h, 0, 0, bm, (int)AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+					s.Blend(t, x, y, w, h, 0, 0, bm, (int)AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 				}
 				catch
 				{
-					s.Blend(t, x, y, w, h, 0, 0, bm, (int)AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+					s.Blend(t, x, y, w, h, 0, 0, bm, (int)AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 				}
 				SelectedViewer.Redraw();
 				SaveState();
@@ -4127,57 +4157,57 @@ namespace AxImages
 
 		private void mnuTest_BFC_Normal_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_NORMAL);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Normal);
 		}
 
 		private void mnuTest_BFC_Multiply_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_MULTIPLY);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Multiply);
 		}
 
 		private void mnuTest_BFC_Screen_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_SCREEN);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Screen);
 		}
 
 		private void mnuTest_BFC_Darken_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_DARKEN);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Darken);
 		}
 
 		private void mnuTest_BFC_ColorDodge_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_COLORDODGE);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_ColorDodge);
 		}
 
 		private void mnuTest_BFC_ColorBurn_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_COLORBURN);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_ColorBurn);
 		}
 
 		private void mnuTest_BFC_Exclusion_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_EXCLUSION);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Exclusion);
 		}
 
 		private void mnuTest_BFC_Overlay_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_OVERLAY);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_Overlay);
 		}
 
 		private void mnuTest_BFC_HardLite_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_HARDLITE);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_HardLight);
 		}
 
 		private void mnuTest_BFC_SoftLite_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_SOFTLITE);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_SoftLight);
 		}
 
 		private void mnuTest_BFC_XOR_Click(object sender, System.EventArgs e)
 		{
-			BlendFromClip(AxImagesLib.AXC_BlendMode.AXC_BLENDMODE_XOR);
+			BlendFromClip(AxImagesLib.AXC_BlendMode.AXI_Blend_XOR);
 		}
 
 		private void mnuTest_FillColor_Click(object sender, System.EventArgs e)
@@ -4203,11 +4233,11 @@ namespace AxImages
 				}
 				try
 				{
-					s.Fill(0, x, y, w, h, AxImagesLib.AXC_ColorFlags.AXC_COLOR_SHADE);
+					s.Fill(0, x, y, w, h, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor);
 				}
 				catch
 				{
-					s.Fill(0, x, y, w, h, AxImagesLib.AXC_ColorFlags.AXC_COLOR_EXTRA);
+					s.Fill(0, x, y, w, h, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 				}
 				SelectedViewer.Redraw();
 				SaveState();
@@ -4240,7 +4270,7 @@ namespace AxImages
 					h = s.Height;
 				}
 				// Sets the green channel to 10 over the region.
-				s.FillChannel (AxImagesLib.AXC_Channel.CN_GREEN, 10, x, y, w, h);
+				s.FillChannel (AxImagesLib.AXC_Channel.AXI_Channel_G, 10, x, y, w, h);
 				SelectedViewer.Redraw();
 				SaveState();
 			} 
@@ -4271,7 +4301,7 @@ namespace AxImages
 					w = s.Width;
 					h = s.Height;
 				}
-				s.InvertChannel(AxImagesLib.AXC_Channel.CN_GREEN, x, y, w, h);
+				s.InvertChannel(AxImagesLib.AXC_Channel.AXI_Channel_G, x, y, w, h);
 				SelectedViewer.Redraw();
 				SaveState();
 			} 
@@ -4307,7 +4337,7 @@ namespace AxImages
 				}
 				// Copies the red channel of the clipboard page into the green channel of the
 				// selected page over the region.
-				s.CopyChannel (AxImagesLib.AXC_Channel.CN_GREEN, src, AxImagesLib.AXC_Channel.CN_RED, x, y, w, h, 0, 0);
+				s.CopyChannel (AxImagesLib.AXC_Channel.AXI_Channel_G, src, AxImagesLib.AXC_Channel.AXI_Channel_R, x, y, w, h, 0, 0);
 				SelectedViewer.Redraw();
 				SaveState();
 			} 
@@ -4426,9 +4456,9 @@ namespace AxImages
         // errors handling
         [DllImport("ixclib30.dll", EntryPoint = "IMG_Err_FormatSeverity", CallingConvention = CallingConvention.StdCall)]
         internal extern static int IXC_Err_FormatSeverity(int errorcode, Byte[] str, Int32 sz);
-        [DllImport("ixclib30.dll ", EntryPoint = "IMG_Err_FormatFacility", CallingConvention = CallingConvention.StdCall)]
+        [DllImport("ixclib30.dll", EntryPoint = "IMG_Err_FormatFacility", CallingConvention = CallingConvention.StdCall)]
         internal extern static int IXC_Err_FormatFacility(int errorcode, Byte[] str, Int32 sz);
-        [DllImport("ixclib30.dll ", EntryPoint = "IMG_Err_FormatErrorCode", CallingConvention = CallingConvention.StdCall)]
+        [DllImport("ixclib30.dll", EntryPoint = "IMG_Err_FormatErrorCode", CallingConvention = CallingConvention.StdCall)]
         internal extern static int IXC_Err_FormatErrorCode(int errorcode, Byte[] str, Int32 sz);
         /// <summary>
         /// Reads a NUL-terminated single-byte string. Each byte maps to the char with the same
