@@ -18,9 +18,14 @@ cd bin
 set +e
 # One mono process per test assembly: Mono's WinForms does not survive a second assembly's forms in one process.
 rc=0
+# Each assembly gets its own empty HOME and temp folder: Mono's file dialog remembers its last folder in
+# ~/.mono and makes thumbnails of every image there on a thread of its own.
 for t in $tests; do
-    mono "$runner" "$(basename "$t")" -noshadow -parallel none | tee -a /tmp/xunit-$$.log
+    scratch=$(mktemp -d)
+    mkdir -p "$scratch/home" "$scratch/tmp"
+    HOME="$scratch/home" TMPDIR="$scratch/tmp" mono "$runner" "$(basename "$t")" -noshadow -parallel none | tee -a /tmp/xunit-$$.log
     [ "${PIPESTATUS[0]}" = 0 ] || rc=1
+    rm -rf "$scratch"
 done
 # The runners' summaries as one plain "N passed, N failed" line.
 grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' /tmp/xunit-$$.log | tr -dc '0-9 \n' \

@@ -651,7 +651,9 @@ Partial Public Class frmMain
 			End If
 			
 			m_Pages.Del(ind)
-			' The tab is removed at the same index so that tabs and pages stay aligned.
+			' The tab is removed at the same index so that tabs and pages stay aligned. The focus
+			' leaves the tab first: Mono's tab control would go on reading a tab that is gone.
+			tabControl.Select()
 			tabControl.TabPages.RemoveAt(ind)
 			RenameTabs()
 		Catch Exp As Exception

@@ -120,4 +120,23 @@ Public Class EditMenuTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub RemovePage_AfterPaste_RemovesEveryTab()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      main.mnuEdit_Copy.PerformClick()
+                      main.mnuEdit_Paste.PerformClick()
+                      Pump()
+                      main.mnuEdit_Remove.PerformClick()
+                      Pump()
+                      main.mnuEdit_Remove.PerformClick()
+                      Pump()
+                      Assert.Equal(0, main.tabControl.TabPages.Count)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
 End Class

@@ -136,6 +136,8 @@ namespace AxImages
 
 		// image manager
 		private AxImagesLib.AxImageManagerClass m_ImageManager;
+		// The callback given to SXC_SetProc, kept here so that it lives as long as the TWAIN object.
+		private ScanerDemo.Twain_Def.Get_Data_Func m_ScanerCallback;
 
 		// pages array
 		private PagesArray m_Pages = null;
@@ -2189,7 +2191,7 @@ namespace AxImages
 				this.Tag = 1;
 
 				// Set callback function
-				ScanerDemo.Twain_Def.SXC_SetProc(wiaObj, new ScanerDemo.Twain_Def.Get_Data_Func (ScanerCallbackFunc), wiaObj);
+				ScanerDemo.Twain_Def.SXC_SetProc(wiaObj, m_ScanerCallback = new ScanerDemo.Twain_Def.Get_Data_Func (ScanerCallbackFunc), wiaObj);
 
 				// Call the dialog to select twain source
 				result = ScanerDemo.Twain_Def.SXC_SelectSourceGUI (wiaObj);
