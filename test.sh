@@ -1,9 +1,11 @@
 #!/bin/bash
 # Builds the whole suite (the native stand-ins in stubs/, then every project of Suite.sln into bin/)
 # and runs every test assembly (bin/*.Tests.dll) with the xunit console runner under mono.
-# Needs DISPLAY (an X server such as Xvfb) for the tests; "bash test.sh build" only builds.
+# The tests use DISPLAY, or xvfb-run when none is set; "bash test.sh build" only builds.
 set -eo pipefail
 cd "$(dirname "$0")"
+# Without a display the tests run under a virtual X server of their own.
+if [ -z "$DISPLAY" ] && [ "$1" != build ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24" bash "$0" "$@"; fi
 mkdir -p bin
 for m in stubs/*/Makefile; do
     [ -f "$m" ] && make -s -C "$(dirname "$m")" OUT="$PWD/bin"
