@@ -3,21 +3,11 @@ using System;
 namespace ScanerDemo
 {
 	/// <summary>
-	/// A library call failed. The message is what the user is shown; FunctionName names the call.
+	/// A library call (funcName) failed. The message is what the user is shown.
 	/// </summary>
 	public class CommonException : Exception
 	{
-		private string m_FunctionName;
-
-		public CommonException(string funcName, string message) : base(message)
-		{
-			m_FunctionName = funcName;
-		}
-
-		public string FunctionName
-		{
-			get { return m_FunctionName; }
-		}
+		public CommonException(string funcName, string message) : base(message) {}
 	}
 
 	/// <summary>

@@ -75,17 +75,20 @@ namespace ScanerDemo
 		}
 
 		/// <summary>
-		/// A bitmap holding its own copy of the rows at scan0 (stride may be negative).
+		/// A 32 bpp bitmap holding its own copy of the 24 bpp rows at scan0 (stride may be negative).
 		/// </summary>
-		private static Bitmap CopyOfRows(int width, int height, int stride, PixelFormat fmt, IntPtr scan0)
+		private static Bitmap CopyOfRows(int width, int height, int stride, IntPtr scan0)
 		{
-			Bitmap bmp = new Bitmap(width, height, fmt);
-			BitmapData bd = bmp.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, fmt);
-			byte[] row = new byte[Math.Abs(stride)];
+			Bitmap bmp = new Bitmap(width, height, PixelFormat.Format32bppRgb);
+			BitmapData bd = bmp.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, PixelFormat.Format32bppRgb);
+			byte[] row = new byte[width * 3];
+			int[] pixels = new int[width];
 			for (int y = 0; y < height; y++)
 			{
 				Marshal.Copy(new IntPtr(scan0.ToInt64() + (long)y * stride), row, 0, row.Length);
-				Marshal.Copy(row, 0, new IntPtr(bd.Scan0.ToInt64() + (long)y * bd.Stride), Math.Min(row.Length, Math.Abs(bd.Stride)));
+				for (int x = 0; x < width; x++)
+					pixels[x] = unchecked((int)0xFF000000) | (row[x * 3 + 2] << 16) | (row[x * 3 + 1] << 8) | row[x * 3];
+				Marshal.Copy(pixels, 0, new IntPtr(bd.Scan0.ToInt64() + (long)y * bd.Stride), width);
 			}
 			bmp.UnlockBits(bd);
 			return bmp;

@@ -231,10 +231,11 @@ namespace ScanerDemo
 					
 				// The Bitmap constructor with a scan0 pointer wraps existing memory, so
 				// DataSizePadded must be the stride GDI+ expects, a multiple of four bytes.
-				// Mono's GDI+ steps four bytes a pixel through wrapped 24 bpp memory, so 24 bpp rows
-				// are copied into a bitmap of its own instead.
+				// Mono's GDI+ steps four bytes a pixel through wrapped 24 bpp memory and leaves a
+				// 24 bpp bitmap of its own blank on screen, so 24 bpp rows are copied into a 32 bpp
+				// bitmap instead.
 				if (pixel_format == System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-					m_Bitmap = CopyOfRows(width, height, DataSizePadded, pixel_format, bitmap_data);
+					m_Bitmap = CopyOfRows(width, height, DataSizePadded, bitmap_data);
 				else
 					m_Bitmap = new System.Drawing.Bitmap(width, height, DataSizePadded, pixel_format, bitmap_data);
 				// The colour table of an indexed DIB (grey levels, for instance) replaces GDI+'s

@@ -307,7 +307,7 @@ namespace ScanerDemo
 			// 
 			this.btnSetYRes.Location = new System.Drawing.Point(136, 48);
 			this.btnSetYRes.Name = "btnSetYRes";
-			this.btnSetYRes.Size = new System.Drawing.Size(64, 21);
+			this.btnSetYRes.Size = new System.Drawing.Size(64, 22);
 			this.btnSetYRes.TabIndex = 5;
 			this.btnSetYRes.Text = "Set this";
 			this.btnSetYRes.Click += new System.EventHandler(this.btnSetYRes_Click);
@@ -316,7 +316,7 @@ namespace ScanerDemo
 			// 
 			this.btnSetXRes.Location = new System.Drawing.Point(136, 24);
 			this.btnSetXRes.Name = "btnSetXRes";
-			this.btnSetXRes.Size = new System.Drawing.Size(64, 21);
+			this.btnSetXRes.Size = new System.Drawing.Size(64, 22);
 			this.btnSetXRes.TabIndex = 4;
 			this.btnSetXRes.Text = "Set this";
 			this.btnSetXRes.Click += new System.EventHandler(this.btnSetXRes_Click);
@@ -372,7 +372,7 @@ namespace ScanerDemo
 			// 
 			this.btnSetBitDepth.Location = new System.Drawing.Point(160, 48);
 			this.btnSetBitDepth.Name = "btnSetBitDepth";
-			this.btnSetBitDepth.Size = new System.Drawing.Size(64, 21);
+			this.btnSetBitDepth.Size = new System.Drawing.Size(64, 22);
 			this.btnSetBitDepth.TabIndex = 8;
 			this.btnSetBitDepth.Text = "Set this";
 			this.btnSetBitDepth.Click += new System.EventHandler(this.btnSetBitDepth_Click);
@@ -396,7 +396,7 @@ namespace ScanerDemo
 			// 
 			this.btnSetPixType.Location = new System.Drawing.Point(160, 24);
 			this.btnSetPixType.Name = "btnSetPixType";
-			this.btnSetPixType.Size = new System.Drawing.Size(64, 21);
+			this.btnSetPixType.Size = new System.Drawing.Size(64, 22);
 			this.btnSetPixType.TabIndex = 5;
 			this.btnSetPixType.Text = "Set this";
 			this.btnSetPixType.Click += new System.EventHandler(this.btnSetPixType_Click);
@@ -526,7 +526,7 @@ namespace ScanerDemo
 			// 
 			this.btnSetMulty.Location = new System.Drawing.Point(72, 100);
 			this.btnSetMulty.Name = "btnSetMulty";
-			this.btnSetMulty.Size = new System.Drawing.Size(64, 21);
+			this.btnSetMulty.Size = new System.Drawing.Size(64, 22);
 			this.btnSetMulty.TabIndex = 10;
 			this.btnSetMulty.Text = "Apply all";
 			this.btnSetMulty.Click += new System.EventHandler(this.btnSetMulty_Click);
@@ -658,6 +658,7 @@ namespace ScanerDemo
 			{
 				int unitsFlags, currentUnits, optimalUnit;
 				m_helper.GetUnits(out unitsFlags,out currentUnits,out optimalUnit);
+				cmbUnits.Items.Clear();
 				int index = -1;
 				foreach(UnitsInfo ui in m_UnitsData)
 				{
@@ -787,6 +788,7 @@ namespace ScanerDemo
 			{
 				int pixTypes, currentType, defType;
 				m_helper.GetPixelTypeInfo(out pixTypes, out currentType, out defType);
+				cmbPixType.Items.Clear();
 				int index = -1;
 				foreach(UnitsInfo ui in m_PixelTypeData)
 				{
@@ -819,6 +821,7 @@ namespace ScanerDemo
 			{
 				int bitsDepths, currentDepth, defDepth;
 				m_helper.GetBitsDepth(out bitsDepths, out currentDepth, out defDepth);
+				cmbBitDepth.Items.Clear();
 				int index = -1;
 				foreach(UnitsInfo ui in m_BppData)
 				{
@@ -852,6 +855,7 @@ namespace ScanerDemo
 				txtImgCount.Text = "1";
 				bool hasFeeder;
 				m_helper.HasFeeder(out hasFeeder);
+				txtHasFeeder.Text = hasFeeder.ToString();
 				// Without a feeder, the whole multi-page group is disabled, including its Apply
 				// button.
 				if(!hasFeeder)

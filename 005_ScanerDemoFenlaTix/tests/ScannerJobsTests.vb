@@ -154,9 +154,15 @@ Public Class ScannerJobsTests
                 Press(dlg, "btnSetXRes", "txtXRes", "150")
                 Press(dlg, "btnSetYRes", "txtYRes", "120")
                 Press(dlg, "btnSetPixType", "cmbPixType", "Gray")
+                Press(dlg, "btnOK")
+                Assert.Equal(4, CType(Member(dlg, "cmbPixType"), ComboBox).Items.Count)
+                Assert.Equal({"8 bpp"}, CType(Member(dlg, "cmbBitDepth"), ComboBox).Items.Cast(Of Object).Select(Function(o) o.ToString()).ToArray())
+                Assert.Equal("True", CType(Member(dlg, "txtHasFeeder"), TextBox).Text)
+                Press(dlg, "btnSetBitDepth")
                 Press(dlg, "btnSetImgLayout", "txtRight", "2")
                 Press(dlg, "btnSetMulty")
             End Sub))
+        Assert.Contains("Set bits depth..." & vbCrLf & "  >>> Operation Successful", Log)
         Assert.Contains("Select feeder..." & vbCrLf & "  >>> Operation Successful", Log)
         Answer("mnuTwain_Scan")
         For Each child In m_Main.MdiChildren
@@ -215,8 +221,10 @@ Public Class ScannerJobsTests
         Assert.Equal({"Error: WIA object is not created"}, Answer("mnuWia_DoTrans"))
     End Sub
 
+    ' Each pixel type's page, as the save writes it from the scanned data, as the child window holds it
+    ' and as the screen shows it.
     <Fact>
-    Public Sub FileSave_WritesTheActivePage_WithoutPageSaysWhy()
+    Public Sub FileSave_WritesTheActivePage_EachPixelTypeShowsOnScreen_WithoutPageSaysWhy()
         Assert.Equal(1, Answer("mnuFile_Save").Count(Function(s) s.StartsWith("Error: ")))
         Dim dir = Path.Combine(Path.GetTempPath(), "sd005-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
@@ -226,15 +234,32 @@ Public Class ScannerJobsTests
         Dim oldPath = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
         Try
+            m_Main.Size = New Size(900, 700)
             Answer("mnuTwain_CreateObj")
-            Answer("mnuTwain_Scan")
+            For Each pixType In {"Black & White", "Gray", "RGB", "Palette"}
+                Answer("mnuTwain_ScanOpt", Sub(dlg) Press(dlg, "btnSetPixType", "cmbPixType", pixType))
+                Answer("mnuTwain_Scan")
+                Assert.Empty(Answer("mnuFile_Save"))
+                Dim box = CType(Member(m_Main.ActiveMdiChild, "pictureBox"), PictureBox)
+                Dim shown = CType(box.Image, Bitmap)
+                box.Refresh()
+                Using saved As New Bitmap(target), screen As New Bitmap(200, 200)
+                    Using g = Graphics.FromImage(screen)
+                        g.CopyFromScreen(box.PointToScreen(Point.Empty), Point.Empty, screen.Size)
+                    End Using
+                    Assert.Equal(shown.Size, saved.Size)
+                    For i = 0 To 9
+                        Dim x = 150 + i * 50, y = 50 + i * 90
+                        Assert.Equal(saved.GetPixel(x, y).ToArgb(), shown.GetPixel(x, y).ToArgb())
+                        Assert.True(screen.GetPixel(i * 20, i * 20).ToArgb() = shown.GetPixel(i * 20, i * 20).ToArgb(), pixType & " on screen at " & (i * 20))
+                    Next
+                End Using
+            Next
+            ' A cancelled chooser saves nothing and says nothing.
+            File.Delete(target)
+            File.WriteAllText(Path.Combine(dir, "zenity"), "#!/bin/sh" & vbLf & "exit 1" & vbLf)
             Assert.Empty(Answer("mnuFile_Save"))
-            Dim shown = CType(Picture(m_Main.ActiveMdiChild), Bitmap)
-            Using saved As New Bitmap(target)
-                Assert.Equal(shown.Size, saved.Size)
-                Assert.Equal(shown.GetPixel(0, 0).ToArgb(), saved.GetPixel(0, 0).ToArgb())
-                Assert.Equal(shown.GetPixel(shown.Width - 1, shown.Height - 1).ToArgb(), saved.GetPixel(shown.Width - 1, shown.Height - 1).ToArgb())
-            End Using
+            Assert.False(File.Exists(target))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
             Directory.Delete(dir, True)

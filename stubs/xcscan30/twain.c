@@ -218,7 +218,7 @@ static void fill_identity(TW_IDENTITY_4 *id)
     id->Version.MinorNum = 0;
     id->Version.Language = 13;  /* English (USA) */
     id->Version.Country = 1;    /* USA */
-    strcpy(id->Version.Info, "1.0 simulated");
+    strcpy(id->Version.Info, "simulated");
     id->ProtocolMajor = 1;
     id->ProtocolMinor = 9;
     id->SupportedGroups = 0x3;  /* control | image */
