@@ -16,6 +16,9 @@ Public Class AcquireTests
         Dim page As AxImagesLib.AxPage = SelectedPage(main)
         Assert.Equal(850, page.Width)
         Assert.Equal(1100, page.Height)
+        Dim xDpi, yDpi As Integer
+        page.GetDPI(xDpi, yDpi)
+        Assert.Equal({100, 100}, {xDpi, yDpi})
         Assert.Equal(0UI, Pixel(page, 27, 500) And &HFFFFFFUI)
         Dim centre As UInteger = Pixel(page, 425, 400)
         For shift As Integer = 0 To 16 Step 8

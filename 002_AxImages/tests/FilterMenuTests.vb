@@ -131,6 +131,35 @@ Public Class FilterMenuTests
               End Sub)
     End Sub
 
+    ' On an 8 bpp alpha RGB page a transparent dot is filled in only when the dialog asks for the alpha channel.
+    <Theory>
+    <InlineData("mnuFilter_Dust")>
+    <InlineData("mnuFilter_Median")>
+    Public Sub DustAndMedian_ProcessAlphaChannel(ByVal item As String)
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      main.mnuImage_Convert_8alphaRgb.PerformClick()
+                      Dim alphaAtDot As New List(Of Integer)
+                      For Each alpha As Boolean In {False, True}
+                          Dim page As AxImagesLib.AxPage = SelectedPage(main)
+                          page.FillChannel(AxImagesLib.AXC_Channel.AXI_Channel_A, 0, 150, 100, 151, 101)
+                          OnDialog(Sub(f)
+                                       DirectCast(Member(f, "chkAlpha"), CheckBox).Checked = alpha
+                                       PressButton(f, "OK")
+                                   End Sub)
+                          DirectCast(Member(main, item), MenuItem).PerformClick()
+                          page = SelectedPage(main)
+                          page.CopyChannel(AxImagesLib.AXC_Channel.AXI_Channel_R, page, AxImagesLib.AXC_Channel.AXI_Channel_A, 150, 100, 151, 101, 150, 100)
+                          alphaAtDot.Add(Red(page, 150, 100))
+                      Next
+                      Assert.Equal({0, 255}, alphaAtDot)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
     <Fact>
     Public Sub Despeckle_RemovesOnlyTheDot()
         RunUI(Sub()

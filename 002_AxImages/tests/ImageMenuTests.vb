@@ -144,6 +144,26 @@ Public Class ImageMenuTests
         End Sub)
     End Sub
 
+    ''' <summary>Vertical moves the columns down; the colour chosen with the dialog's button fills the corners.</summary>
+    <Fact>
+    Public Sub Shear_Vertical_OnTheChosenBackground()
+        WithMain(Sub(main)
+            OnDialog(Sub(d)
+                         Dim dlg As frmShear = DirectCast(d, frmShear)
+                         dlg.radioButton2.Checked = True
+                         dlg.colorDlg.Color = Color.Red
+                         OnDialog(Sub(c) PressButton(c, "OK"))
+                         dlg.btnBgColor.PerformClick()
+                         dlg.udAngle.Value = 45
+                         PressButton(d, "OK")
+                     End Sub)
+            main.mnuImage_Shear.PerformClick()
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({300, 499}, {page.Width, page.Height})
+            Assert.Equal({&HCCFFCCUI, &HFFUI, &HCCFFCCUI, &HFFUI}, {Pixel(page, 0, 0), Pixel(page, 299, 0), Pixel(page, 0, 199), Pixel(page, 0, 300)})
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub Deskew_StraightensSlantedLines()
         WithMain(Sub(main)

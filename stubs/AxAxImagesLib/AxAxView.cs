@@ -29,6 +29,9 @@ namespace AxAxImagesLib
         private bool m_Selecting;
         private Point m_SelStart;
 
+        // Fingerprint of the bound page's size and pixels when the view last looked (see OnIdle).
+        private long m_Shown;
+
         private readonly HScrollBar m_HScroll = new HScrollBar();
         private readonly VScrollBar m_VScroll = new VScrollBar();
         // Where the page is drawn in the client area, and its size there.
@@ -273,6 +276,41 @@ namespace AxAxImagesLib
             int x = (int)Math.Floor((client.X - r.X) * m_PageSize.Width / r.Width + 0.5f);
             int y = (int)Math.Floor((client.Y - r.Y) * m_PageSize.Height / r.Height + 0.5f);
             return new Point(Math.Max(0, Math.Min(x, m_PageSize.Width)), Math.Max(0, Math.Min(y, m_PageSize.Height)));
+        }
+
+        // The component's view repaints when its page changes; the callers change pages and do not
+        // call Redraw, so the view looks at its page whenever the program has handled its messages.
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            Application.Idle += OnIdle;
+        }
+
+        protected override void OnHandleDestroyed(EventArgs e)
+        {
+            Application.Idle -= OnIdle;
+            base.OnHandleDestroyed(e);
+        }
+
+        private void OnIdle(object sender, EventArgs e)
+        {
+            // A hidden view (another tab) is painted afresh when it shows.
+            if (!Visible)
+                return;
+            AxPageClass page = m_Page as AxPageClass;
+            long shown = 0;
+            if (page != null)
+            {
+                shown = ((long)page.m_Width << 32) ^ page.m_Height;
+                uint[] pixels = page.m_Pixels;
+                for (int i = 0; i < pixels.Length; i++)
+                    shown = (shown ^ pixels[i]) * 1099511628211L;
+            }
+            if (shown != m_Shown)
+            {
+                m_Shown = shown;
+                Redraw();
+            }
         }
 
         protected override void OnResize(EventArgs e)

@@ -72,6 +72,14 @@ namespace AxImagesLib
                 try
                 {
                     m_Pages = PageCodec.Decode(image, PageCodec.IsTiff(bytes) ? PageCodec.ReadTiffPages(bytes) : null, name, new RowProgress { Image = this });
+                    // System.Drawing gives a BMP 96 DPI whatever its header says: the header's pixels per metre count.
+                    if (bytes.Length >= 46 && bytes[0] == 'B' && bytes[1] == 'M' && BitConverter.ToInt32(bytes, 14) >= 40
+                        && BitConverter.ToInt32(bytes, 38) > 0 && BitConverter.ToInt32(bytes, 42) > 0)
+                        foreach (AxPageClass p in m_Pages)
+                        {
+                            p.m_XDpi = (int)Math.Round(BitConverter.ToInt32(bytes, 38) * 0.0254);
+                            p.m_YDpi = (int)Math.Round(BitConverter.ToInt32(bytes, 42) * 0.0254);
+                        }
                 }
                 catch (Exception e) when (!(e is COMException))
                 {
