@@ -862,6 +862,16 @@ Partial Public Class frmMain
 
         m_ImageManager.Init()
 
+        ' The option dialogs offer the modes that the component supports.
+        m_ScaleData.bLinear = True
+        m_ScaleData.bBilinear = True
+        m_ScaleData.bBicubic = True
+        m_ShearData.sHorz.bFast = True
+        m_ShearData.sHorz.bAntialias = True
+        m_ShearData.sVert.bFast = True
+        m_ShearData.sVert.bAntialias = True
+        m_FreeRotateData.bAntialias = True
+
         ' The form opens with one 300 by 200 image, so the test menu has a page at once.
         CreateNewImage(300, 200, 5, &HCCFFCC)
 

@@ -122,6 +122,7 @@ Public Class ImageMenuTests
             OnDialog(Sub(d)
                          DirectCast(d, frmScale).udWidth.Value = 600
                          DirectCast(d, frmScale).udHeight.Value = 100
+                         Assert.True(DirectCast(d, frmScale).rdoBicubic.Enabled)
                          PressButton(d, "OK")
                      End Sub)
             main.mnuImage_Scale.PerformClick()
@@ -135,6 +136,7 @@ Public Class ImageMenuTests
         WithMain(Sub(main)
             OnDialog(Sub(d)
                          DirectCast(d, frmShear).udAngle.Value = 45
+                         Assert.True(DirectCast(d, frmShear).rdoAntialias.Enabled)
                          PressButton(d, "OK")
                      End Sub)
             main.mnuImage_Shear.PerformClick()
@@ -215,6 +217,7 @@ Public Class ImageMenuTests
             OnDialog(Sub(d)
                          Dim dlg As frmDeskew = DirectCast(d, frmDeskew)
                          dlg.udAngle.Value = 30
+                         Assert.True(dlg.rdoAntialias.Enabled)
                          dlg.colorDlg.Color = Color.Red
                          OnDialog(Sub(c) PressButton(c, "OK"))
                          dlg.btnColor.PerformClick()

@@ -1685,6 +1685,11 @@ namespace AxImages
 			// CreateNewImage below depends on it.
 			m_ImageManager.Init();
 			m_ImageManager.UnlockDemo("YOUR-UNLOCK-KEY","YOUR-UNLOCK-CODE");
+			// The option dialogs offer the modes that the component supports.
+			m_ScaleData.bLinear = m_ScaleData.bBilinear = m_ScaleData.bBicubic = true;
+			m_ShearData.sHorz.bFast = m_ShearData.sHorz.bAntialias = true;
+			m_ShearData.sVert.bFast = m_ShearData.sVert.bAntialias = true;
+			m_FreeRotateData.bAntialias = true;
 			// The form starts with a blank 300×200 RGB page so the viewer, menus and undo history
 			// all exist from the first paint.
 			CreateNewImage(300, 200, AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB, 0xCCCCCC);
