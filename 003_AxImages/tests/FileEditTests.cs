@@ -31,11 +31,11 @@ public class FileEditTests
 		});
 	}
 
-	/// <summary>Save page as / Save image as go through the save dialog; Open reads them back, showing its progress.</summary>
+	/// <summary>Save page as / Save image as (toolbar and menu) go through the save dialog; Open reads them back, showing its progress.</summary>
 	[Fact]
 	public void SavePage_SaveImage_Open()
 	{
-		string png = TempFile("page.png"), tif = TempFile("image.tif"), txt = TempFile("notes.txt");
+		string png = TempFile("page.png"), tif = TempFile("image.tif"), tif2 = TempFile("image2.tif"), txt = TempFile("notes.txt");
 		System.IO.File.WriteAllText(txt, "not an image");
 		WithMain(main =>
 		{
@@ -47,6 +47,8 @@ public class FileEditTests
 			Click(main, "mnuEdit_Paste");
 			OnDialog(d => ChooseFile(d, tif));
 			Tool(main, "tlbbtnFileSave");
+			OnDialog(d => ChooseFile(d, tif2));
+			Click(main, "mnuFile_SaveImage");
 			var shown = new System.Collections.Generic.List<string>();
 			((Control)Member(main, "statusBar")).TextChanged += (s, e) => shown.Add(((Control)s).Text);
 			OnDialog(d => ChooseFile(d, tif));
@@ -57,6 +59,9 @@ public class FileEditTests
 			Tool(main, "tlbbtnFileOpen");
 			Assert.Equal(1, Tabs(main).TabPages.Count);
 			Assert.Equal(new[] { 0x123456u, 0xCCCCCCu }, new[] { Pixel(Page(main), 5, 7), Pixel(Page(main), 6, 7) });
+			OnDialog(d => ChooseFile(d, tif2));
+			Click(main, "mnuFile_Open");
+			Assert.Equal(2, Tabs(main).TabPages.Count);
 
 			Watch box = null;
 			OnDialog(d => { box = OnDialog(b => Press(b, "OK")); ChooseFile(d, txt); });

@@ -125,10 +125,13 @@ public class ImageMenuTests
 			Assert.Equal(new[] { 499, 200 }, Size(Page(main)));
 			Assert.Equal(new[] { 0u, 0xCCCCCCu }, new[] { Pixel(Page(main), 0, 0), Pixel(Page(main), 0, 199) });
 			Click(main, "mnuEdit_undo");
+			for (int x = 50; x < 250; x++) // a 2-pixel line slanted by 4 degrees
+				for (int d = 0; d < 2; d++) Page(main).SetPixel(x, 100 + d - (int)(x * Math.Tan(4 * Math.PI / 180)), 0, Nearest);
 			Watch deskew = OnDialog(d => Press(d, "OK"));
 			Click(main, "mnuImage_Deskew");
 			Assert.Equal("Deskew Options", deskew.Form.Text);
 			Assert.Equal(new[] { 300, 200 }, Size(Page(main)));
+			Assert.InRange(Enumerable.Range(30, 140).Max(y => Enumerable.Range(60, 180).Count(x => Pixel(Page(main), x, y) == 0)), 150, 180); // level again
 			Watch rotate = OnDialog(d => { Find<NumericUpDown>(d, "udAngle").Value = 30; Press(d, "OK"); });
 			Click(main, "mnuImage_Rotate_Free");
 			Assert.Equal("Free Rotate Options", rotate.Form.Text);
