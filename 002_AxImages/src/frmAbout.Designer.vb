@@ -43,7 +43,7 @@ Partial Class frmAbout
         Me.lblDescription.Name = "lblDescription"
         Me.lblDescription.Size = New System.Drawing.Size(264, 40)
         Me.lblDescription.TabIndex = 1
-        Me.lblDescription.Text = "Visual Basic demo of the AxImages imaging component."
+        Me.lblDescription.Text = "Demo of the AxImages imaging component."
         '
         'btnOK
         '
