@@ -31,6 +31,8 @@ namespace AxAxImagesLib
 
         // Fingerprint of the bound page's size and pixels when the view last looked (see OnIdle).
         private long m_Shown;
+        // Looks at the bound page too, as Mono's Application.Idle stays silent during some modal waits.
+        private readonly Timer m_Timer = new Timer();
 
         private readonly HScrollBar m_HScroll = new HScrollBar();
         private readonly VScrollBar m_VScroll = new VScrollBar();
@@ -50,6 +52,8 @@ namespace AxAxImagesLib
             m_VScroll.ValueChanged += delegate { Invalidate(); };
             Controls.Add(m_HScroll);
             Controls.Add(m_VScroll);
+            m_Timer.Interval = 150;
+            m_Timer.Tick += OnIdle;
         }
 
         /// <summary>Persisted state of the ActiveX control; kept only so the designer code can set it.</summary>
@@ -72,6 +76,7 @@ namespace AxAxImagesLib
             m_Page = pAxPage;
             m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
             Redraw();
+            m_Timer.Start();
         }
 
         /// <summary>Stops showing the page; the view is left empty.</summary>
@@ -80,6 +85,7 @@ namespace AxAxImagesLib
             m_Page = null;
             m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
             Redraw();
+            m_Timer.Stop();
         }
 
         /// <summary>Repaints the view from the bound page, after its pixels or its size changed.</summary>
@@ -279,7 +285,8 @@ namespace AxAxImagesLib
         }
 
         // The component's view repaints when its page changes; the callers change pages and do not
-        // call Redraw, so the view looks at its page whenever the program has handled its messages.
+        // call Redraw, so the view looks at its page whenever the program has handled its messages
+        // (and from m_Timer while a page is bound).
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
@@ -290,6 +297,13 @@ namespace AxAxImagesLib
         {
             Application.Idle -= OnIdle;
             base.OnHandleDestroyed(e);
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+                m_Timer.Dispose();
+            base.Dispose(disposing);
         }
 
         private void OnIdle(object sender, EventArgs e)

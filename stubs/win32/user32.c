@@ -1,9 +1,12 @@
 /* Stand-in for user32.dll: the functions the demos call. IsClipboardFormatAvailable answers from
- * the X11 CLIPBOARD selection (Mono's WinForms clipboard owns it once the program copies);
- * DrawText draws into a page DC of the gdi32 stand-in through cairo. */
+ * the X11 CLIPBOARD selection (Mono's WinForms clipboard owns it once the program copies) and the
+ * targets its owner offers; DrawText draws into a page DC of the gdi32 stand-in through cairo. */
 #include <math.h>
+#include <poll.h>
 #include <stdlib.h>
 #include <string.h>
+#include <time.h>
+#include <X11/Xatom.h>
 #include <X11/Xlib.h>
 #include "gdi_objects.h"
 
@@ -14,16 +17,86 @@
 #define DT_SINGLELINE 0x20
 #define DT_NOCLIP 0x100
 
-static Display *display;
+#define CF_TEXT 1
+#define CF_BITMAP 2
+#define CF_DIB 8
+#define CF_UNICODETEXT 13
 
+static Display *display;
+static Window window;                    /* unmapped; receives the owner's list of targets */
+
+/* Whether an X target carries an image (Mono offers PIXMAP and BITMAP for an image; the component
+ * stand-in's page goes under its own format name) or text. */
+static int offers(const char *target, int image)
+{
+    if (image)
+        return !strcmp(target, "image/bmp") || !strcmp(target, "image/x-bmp") || !strcmp(target, "image/png")
+            || !strcmp(target, "PIXMAP") || !strcmp(target, "BITMAP") || !strcmp(target, "AxImagesLib.DIB");
+    return !strcmp(target, "UTF8_STRING") || !strcmp(target, "STRING") || !strcmp(target, "TEXT")
+        || !strncmp(target, "text/plain", 10);
+}
+
+static long milliseconds(void)
+{
+    struct timespec now;
+    clock_gettime(CLOCK_MONOTONIC, &now);
+    return now.tv_sec * 1000L + now.tv_nsec / 1000000L;
+}
+
+/* Asks the CLIPBOARD owner for its targets (200 ms at most). An owner that does not answer in time
+ * (this very process, whose message loop waits for this call) is taken to offer the format. */
 int IsClipboardFormatAvailable(int format)
 {
-    (void)format;                        /* an owner may serve any format; X tells no more without a request */
+    Atom clipboard, property, type, *targets = NULL;
+    XEvent event;
+    int bits, image = format == CF_DIB || format == CF_BITMAP, found = 0;
+    unsigned long count = 0, after, i;
+    long deadline;
+    char **names;
+    struct pollfd fd;
+
     if (!display)
         display = XOpenDisplay(NULL);
     if (!display)
         return 0;
-    return XGetSelectionOwner(display, XInternAtom(display, "CLIPBOARD", False)) != None;
+    clipboard = XInternAtom(display, "CLIPBOARD", False);
+    if (XGetSelectionOwner(display, clipboard) == None)
+        return 0;
+    if (!image && format != CF_TEXT && format != CF_UNICODETEXT)
+        return 1;                        /* an owner may serve any other format */
+    if (!window)
+        window = XCreateSimpleWindow(display, DefaultRootWindow(display), 0, 0, 1, 1, 0, 0, 0);
+    while (XCheckTypedWindowEvent(display, window, SelectionNotify, &event))
+        ;                                /* late answers to earlier questions */
+    property = XInternAtom(display, "STUB_CLIPBOARD_TARGETS", False);
+    XConvertSelection(display, clipboard, XInternAtom(display, "TARGETS", False), property, window, CurrentTime);
+    XFlush(display);
+    fd.fd = ConnectionNumber(display);
+    fd.events = POLLIN;
+    deadline = milliseconds() + 200;
+    while (!XCheckTypedWindowEvent(display, window, SelectionNotify, &event)) {
+        long left = deadline - milliseconds();
+        if (left <= 0)
+            return 1;
+        poll(&fd, 1, (int)left);
+    }
+    if (event.xselection.property == None)
+        return 0;
+    if (XGetWindowProperty(display, window, property, 0, 4096, True, XA_ATOM, &type, &bits, &count, &after,
+            (unsigned char **)&targets) != Success || type != XA_ATOM || bits != 32 || !count) {
+        if (targets)
+            XFree(targets);
+        return 0;
+    }
+    names = calloc(count, sizeof *names);
+    if (names && XGetAtomNames(display, targets, (int)count, names))
+        for (i = 0; i < count; i++) {
+            found |= offers(names[i], image);
+            XFree(names[i]);
+        }
+    free(names);
+    XFree(targets);
+    return found;
 }
 
 int SetRect(RECT *lprc, int xLeft, int yTop, int xRight, int yBottom)
