@@ -148,10 +148,7 @@ namespace AxImagesLib
                     p.m_Pixels[i] = (a << 24) | (r << 16) | (g << 8) | b;
                 }
             }
-            if (tiff.Palette != null)
-                p.SnapToPalette();
-            else
-                p.Normalize();
+            p.Normalize();
         }
 
         /// <summary>

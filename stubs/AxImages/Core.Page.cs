@@ -99,19 +99,6 @@ namespace AxImagesLib
             return p;
         }
 
-        /// <summary>Sets every pixel to the nearest palette colour (after a load, where the pixels should already be palette colours).</summary>
-        internal void SnapToPalette()
-        {
-            Dictionary<uint, uint> map = new Dictionary<uint, uint>();
-            for (int i = 0; i < m_Pixels.Length; i++)
-            {
-                uint c;
-                if (!map.TryGetValue(m_Pixels[i], out c))
-                    map[m_Pixels[i]] = c = m_Palette[NearestIndex(m_Palette, m_Pixels[i])];
-                m_Pixels[i] = c;
-            }
-        }
-
         /// <summary>The palette the page shows: its own for indexed pages, the gray ramp (or the one set) for gray pages, none otherwise.</summary>
         internal uint[] PaletteView()
         {

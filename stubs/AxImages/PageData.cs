@@ -108,12 +108,20 @@ namespace AxImagesLib
         internal void Normalize()
         {
             bool alpha = HasAlpha(m_Format), gray = IsGrayFormat(m_Format), indexed = IsIndexedFormat(m_Format) && m_Palette != null;
+            // The nearest palette entry of each colour is looked up once.
+            System.Collections.Generic.Dictionary<uint, uint> nearest = indexed ? new System.Collections.Generic.Dictionary<uint, uint>() : null;
             for (int i = 0; i < m_Pixels.Length; i++)
             {
                 uint p = m_Pixels[i];
                 if (!alpha) p |= 0xFF000000;
                 if (gray) { uint l = Luma(p); p = (p & 0xFF000000) | (l << 16) | (l << 8) | l; }
-                else if (indexed) p = m_Palette[NearestIndex(m_Palette, p)];
+                else if (indexed)
+                {
+                    uint q;
+                    if (!nearest.TryGetValue(p, out q))
+                        nearest[p] = q = m_Palette[NearestIndex(m_Palette, p)];
+                    p = q;
+                }
                 m_Pixels[i] = p;
             }
         }

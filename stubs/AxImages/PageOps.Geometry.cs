@@ -58,7 +58,7 @@ namespace AxImagesLib
                 ReportProgress(2, y + 1);
             }
             m_Width = Width; m_Height = Height; m_Pixels = dst;
-            if (ScaleMethod != en_AXC_ScaleMethod.AXI_ScaleMethod_Linear) ImageMenuOps.Fit(this, m_Pixels);
+            if (ScaleMethod != en_AXC_ScaleMethod.AXI_ScaleMethod_Linear) Normalize();
             ReportProgress(3, Height);
         }
 
@@ -179,15 +179,15 @@ namespace AxImagesLib
             switch (flags)
             {
                 case AXC_ColorFlags.AXI_Color_Index:
-                    if (!indexed) return FromOle(bkColor);
+                    if (!indexed) return AxPageClass.FromOle(bkColor);
                     if (bkColor >= (uint)p.m_Palette.Length) throw p.Fail(AxErrors.FacilityImaging, AxErrors.InvalidArgument);
                     return p.m_Palette[bkColor] | 0xFF000000;
                 case AXC_ColorFlags.AXI_Color_Nearest:
                 case AXC_ColorFlags.AXI_Color_AddColor:
-                    return FromOle(bkColor);
+                    return AxPageClass.FromOle(bkColor);
                 case AXC_ColorFlags.AXI_Color_UseAlpha:
                     if (!AxPageClass.HasAlpha(p.m_Format)) throw p.Fail(AxErrors.FacilityImaging, AxErrors.BadPageFormat);
-                    return FromOle(bkColor) & 0x00FFFFFF;
+                    return AxPageClass.FromOle(bkColor) & 0x00FFFFFF;
                 default:
                     throw p.Fail(AxErrors.FacilityImaging, AxErrors.InvalidArgument);
             }
@@ -215,7 +215,7 @@ namespace AxImagesLib
                 palette = grown.ToArray();
             }
             p.m_Width = w; p.m_Height = h; p.m_Pixels = pixels; p.m_Palette = palette;
-            Fit(p, pixels);
+            p.Normalize();
         }
 
         /// <summary>Pixel (x, y), or the edge pixel (clamp) or bg outside the page.</summary>
