@@ -29,9 +29,10 @@ namespace AxAxImagesLib
         private bool m_Selecting;
         private Point m_SelStart;
 
-        // Fingerprint of the bound page's size and pixels when the view last looked (see OnIdle).
+        // Fingerprint of the bound page's size and pixels when the view last looked (see CheckPage).
         private long m_Shown;
-        // Looks at the bound page too, as Mono's Application.Idle stays silent during some modal waits.
+        // Looks at the bound page while one is bound (Mono's Application.Idle stays silent during
+        // some modal waits, so it is not used for this).
         private readonly Timer m_Timer = new Timer();
 
         private readonly HScrollBar m_HScroll = new HScrollBar();
@@ -53,7 +54,7 @@ namespace AxAxImagesLib
             Controls.Add(m_HScroll);
             Controls.Add(m_VScroll);
             m_Timer.Interval = 150;
-            m_Timer.Tick += OnIdle;
+            m_Timer.Tick += CheckPage;
         }
 
         /// <summary>Persisted state of the ActiveX control; kept only so the designer code can set it.</summary>
@@ -284,21 +285,6 @@ namespace AxAxImagesLib
             return new Point(Math.Max(0, Math.Min(x, m_PageSize.Width)), Math.Max(0, Math.Min(y, m_PageSize.Height)));
         }
 
-        // The component's view repaints when its page changes; the callers change pages and do not
-        // call Redraw, so the view looks at its page whenever the program has handled its messages
-        // (and from m_Timer while a page is bound).
-        protected override void OnHandleCreated(EventArgs e)
-        {
-            base.OnHandleCreated(e);
-            Application.Idle += OnIdle;
-        }
-
-        protected override void OnHandleDestroyed(EventArgs e)
-        {
-            Application.Idle -= OnIdle;
-            base.OnHandleDestroyed(e);
-        }
-
         protected override void Dispose(bool disposing)
         {
             if (disposing)
@@ -306,7 +292,9 @@ namespace AxAxImagesLib
             base.Dispose(disposing);
         }
 
-        private void OnIdle(object sender, EventArgs e)
+        // The component's view repaints when its page changes; the callers change pages and do not
+        // call Redraw, so the view looks at its page from m_Timer while a page is bound.
+        private void CheckPage(object sender, EventArgs e)
         {
             // A hidden view (another tab) is painted afresh when it shows.
             if (!Visible)
