@@ -26,29 +26,15 @@ Public Class AcquireTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub AcquireViaTwain_OpensTheScannedPage()
+    <Theory>
+    <InlineData("mnuFile_Twain")>
+    <InlineData("mnuFile_WIA")>
+    Public Sub Acquire_OpensTheScannedPage(ByVal item As String)
         RunUI(Sub()
                   Dim main As frmMain = StartMain()
                   Try
                       Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
-                      main.mnuFile_Twain.PerformClick()
-                      Pump(400)
-                      Assert.False(box.Seen, box.Message)
-                      AssertScannedPage(main)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AcquireViaWia_OpensTheScannedPage()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
-                      main.mnuFile_WIA.PerformClick()
+                      DirectCast(Member(main, item), MenuItem).PerformClick()
                       Pump(400)
                       Assert.False(box.Seen, box.Message)
                       AssertScannedPage(main)
