@@ -153,9 +153,10 @@ namespace ScanerDemo
 			base.Dispose( disposing );
 
 			// Runs after base.Dispose and whether or not disposing is true, so the unmanaged copy
-			// is released on every dispose path.
+			// is released on every dispose path; cleared once freed, as Dispose may run more than once.
 			if (m_BitmapData != IntPtr.Zero)
 				Marshal.FreeHGlobal(m_BitmapData);
+			m_BitmapData = IntPtr.Zero;
 		}
 
 		#region Windows Form Designer generated code

@@ -12,6 +12,7 @@ Partial Class frmChild
         If m_BitmapData <> IntPtr.Zero Then
             System.Runtime.InteropServices.Marshal.FreeHGlobal(m_BitmapData)
         End If
+        m_BitmapData = IntPtr.Zero
     End Sub
 
     'Required by the Windows Form Designer

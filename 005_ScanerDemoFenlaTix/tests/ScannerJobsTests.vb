@@ -140,6 +140,21 @@ Public Class ScannerJobsTests
         Assert.Contains("End of data transfer", Log)
     End Sub
 
+    ' Mono disposes a closed MDI child more than once; its pixel copy must be freed only once.
+    <Fact>
+    Public Sub ClosingAScannedPage_ThenFileExit_EndsNormally()
+        Answer("mnuTwain_CreateObj")
+        Answer("mnuTwain_Scan")
+        m_Main.MdiChildren(0).Close()
+        Application.DoEvents()
+        Assert.Empty(m_Main.MdiChildren)
+        Answer("mnuFileExit")
+        Application.DoEvents()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.False(m_Main.Visible)
+    End Sub
+
     <Fact>
     Public Sub Twain_ScanOptions_ShowAndSetTheCapabilities()
         Answer("mnuTwain_CreateObj")
