@@ -652,9 +652,13 @@ Partial Public Class frmMain
 			
 			m_Pages.Del(ind)
 			' The tab is removed at the same index so that tabs and pages stay aligned. The focus
-			' leaves the tab first: Mono's tab control would go on reading a tab that is gone.
+			' leaves the tab first: Mono's tab control would go on reading a tab that is gone. No tab
+			' is selected while it goes; the tab now at its place (or the last) is selected after, so
+			' that it is shown and SelectedIndexChanged sets its Undo and Redo.
 			tabControl.Select()
+			tabControl.SelectedIndex = -1
 			tabControl.TabPages.RemoveAt(ind)
+			tabControl.SelectedIndex = Math.Min(ind, tabControl.TabPages.Count - 1)
 			RenameTabs()
 		Catch Exp As Exception
 			If Not IsImgHavePage() Then
@@ -677,7 +681,7 @@ Partial Public Class frmMain
 		If bInsertTab Then
 			CreateViewer(m_Pages.Length - 1)
 			If bSelInserted Then
-				tabControl.TabPages(m_Pages.Length - 1).Select()
+				tabControl.SelectedIndex = m_Pages.Length - 1
 			End If
 			
 			AddToStateArr(tabControl.TabPages.Count - 1)

@@ -38,6 +38,7 @@ Public Class ClipboardTests
                    Assert.Equal(2, main.tabControl.TabPages.Count)
                    Assert.Equal({20, 10, 0, &HCCFFCC}, {page.Width, page.Height, CInt(Pixel(page, 0, 0)), CInt(Pixel(page, 19, 9))})
 
+                   main.tabControl.SelectedIndex = 0
                    SelectedViewer(main).SetSelRect(0, 0, 0, 0)
                    main.mnuEdit_CopyToClip.PerformClick()
                    main.mnuEdit_FromClip.PerformClick()

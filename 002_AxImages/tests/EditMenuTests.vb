@@ -83,6 +83,34 @@ Public Class EditMenuTests
               End Sub)
     End Sub
 
+    ' A pasted page's tab is selected; after a cut, the tab that moves in shows its page and its own Undo.
+    <Fact>
+    Public Sub PasteSelectsTheNewTab_CutShowsTheNextWithItsUndo()
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      main.mnuEdit_Copy.PerformClick()
+                      main.mnuEdit_Paste.PerformClick()
+                      Pump()
+                      Assert.Equal(1, main.tabControl.SelectedIndex)
+                      Assert.True(main.tabControl.TabPages(1).Visible)
+                      main.mnuImage_Adj_Invert.PerformClick()
+
+                      main.tabControl.SelectedIndex = 0
+                      Pump()
+                      Assert.False(main.mnuEdit_undo.Enabled)
+                      main.mnuEdit_Cut.PerformClick()
+                      Pump()
+                      Assert.True(main.tabControl.TabPages(0).Visible)
+                      Assert.True(main.mnuEdit_undo.Enabled)
+                      main.mnuEdit_undo.PerformClick()
+                      Assert.Equal(&HCCFFCCUI, Pixel(SelectedPage(main), 0, 0) And &HFFFFFFUI)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
     <Fact>
     Public Sub CopyPasteCutRemove_Toolbar()
         RunUI(Sub()

@@ -2551,8 +2551,12 @@ namespace AxImages
 				}
 				m_Pages.Del(ind);
 				// Mono: with the focus inside the removed tab, the tab control would read a tab that is gone.
+				// No tab is selected while it goes; the tab now at its place (or the last) is selected
+				// after, so that it is shown and SelectedIndexChanged sets its Undo and Redo.
 				tabControl.Select();
+				tabControl.SelectedIndex = -1;
 				tabControl.TabPages.RemoveAt(ind);
+				tabControl.SelectedIndex = Math.Min(ind, tabControl.TabPages.Count - 1);
 				RenameTabs();
 			} 
 			catch (Exception ex) 
@@ -2587,7 +2591,7 @@ namespace AxImages
 			{
 				CreateViewer(m_Pages.Length-1);
 				if (bSelInserted)
-					tabControl.TabPages[m_Pages.Length-1].Select();
+					tabControl.SelectedIndex = m_Pages.Length-1;
 				AddToStateArr(tabControl.TabPages.Count-1);
 			}
 		}

@@ -145,6 +145,31 @@ public class FileEditTests
 		});
 	}
 
+	/// <summary>A pasted page's tab is selected; after a cut, the tab that moves in shows its page and its own Undo.</summary>
+	[Fact]
+	public void PasteSelectsTheNewTab_CutShowsTheNextWithItsUndo()
+	{
+		WithMain(main =>
+		{
+			Click(main, "mnuEdit_Copy");
+			Click(main, "mnuEdit_Paste");
+			Pump();
+			Assert.Equal(1, Tabs(main).SelectedIndex);
+			Assert.True(Tabs(main).TabPages[1].Visible);
+			Click(main, "mnuImage_Adj_Invert");
+
+			Tabs(main).SelectedIndex = 0;
+			Pump();
+			Assert.False(Menu(main, "mnuEdit_undo").Enabled);
+			Click(main, "mnuEdit_Cut");
+			Pump();
+			Assert.True(Tabs(main).TabPages[0].Visible);
+			Assert.True(Menu(main, "mnuEdit_undo").Enabled);
+			Click(main, "mnuEdit_undo");
+			Assert.Equal(0xCCCCCCu, Pixel(Page(main), 0, 0));
+		});
+	}
+
 	/// <summary>Create from clipboard asks first: Cancel keeps the image, No appends the clipboard page, Yes replaces the pages.</summary>
 	[Fact]
 	public void CopyToClipboard_CreateFromClipboard_YesNoCancel()
