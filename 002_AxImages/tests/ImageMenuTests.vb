@@ -82,6 +82,18 @@ Public Class ImageMenuTests
         End Sub)
     End Sub
 
+    ' The view puts its selection on the page; Invert changes only that rectangle.
+    <Fact>
+    Public Sub Invert_WithASelection_ChangesOnlyTheSelection()
+        WithMain(Sub(main)
+            SelectedViewer(main).SetSelRect(8, 6, 40, 30)
+            Click(main, "mnuImage_Adj_Invert")
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({&H330033UI, &H330033UI, &HCCFFCCUI, &HCCFFCCUI},
+                         {Pixel(page, 8, 6), Pixel(page, 39, 29), Pixel(page, 40, 29), Pixel(page, 7, 6)})
+        End Sub)
+    End Sub
+
     <Theory>
     <InlineData("mnuImage_Convert_1Indexed", AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed, &HFFFFFFUI)>
     <InlineData("mnuImage_Convert_8Indexed", AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed, &HCCFFCCUI)>

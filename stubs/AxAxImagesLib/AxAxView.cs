@@ -1,7 +1,8 @@
 // Stand-in for the ActiveX wrapper AxAxImagesLib.AxAxView (the component's page view control, normally
 // generated from the registered control). A plain WinForms control that shows the pixels of its bound
 // page: zoom (CtlScale, percent), stretch styles, position of a page smaller than the window, scroll
-// bars, and a rubber-band selection made with the left mouse button, kept in page coordinates.
+// bars, and a rubber-band selection made with the left mouse button, kept in page coordinates and
+// handed to the bound page (whose Invert and ToGrayscale use it).
 namespace AxAxImagesLib
 {
     using System;
@@ -74,8 +75,10 @@ namespace AxAxImagesLib
         /// <summary>Shows pAxPage from now on; any selection is dropped.</summary>
         public void BindToPage(AxPage pAxPage)
         {
-            m_Page = pAxPage;
             m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
+            ShareSelection();
+            m_Page = pAxPage;
+            ShareSelection();
             Redraw();
             m_Timer.Start();
         }
@@ -83,8 +86,9 @@ namespace AxAxImagesLib
         /// <summary>Stops showing the page; the view is left empty.</summary>
         public void UnbindPage()
         {
-            m_Page = null;
             m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
+            ShareSelection();
+            m_Page = null;
             Redraw();
             m_Timer.Stop();
         }
@@ -152,6 +156,7 @@ namespace AxAxImagesLib
                 {
                     m_Selecting = false;
                     m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
+                    ShareSelection();
                     Invalidate();
                 }
             }
@@ -187,7 +192,19 @@ namespace AxAxImagesLib
             m_SelTop = Math.Min(Top, Bottom);
             m_SelRight = Math.Max(Left, Right);
             m_SelBottom = Math.Max(Top, Bottom);
+            ShareSelection();
             Invalidate();
+        }
+
+        /// <summary>Puts the selection on the bound page (as GetSelRect gives it), or takes it back when there is none.</summary>
+        private void ShareSelection()
+        {
+            AxPageClass page = m_Page as AxPageClass;
+            if (page == null)
+                return;
+            int l, t, r, b;
+            GetSelRect(out l, out t, out r, out b);
+            page.m_Selection = r > l ? new[] { l, t, r, b } : null;
         }
 
         /// <summary>Recomputes the displayed size and place of the page and the scroll bars.</summary>
@@ -359,6 +376,7 @@ namespace AxAxImagesLib
             // A click without dragging leaves an empty rectangle: no selection.
             if (m_SelRight <= m_SelLeft || m_SelBottom <= m_SelTop)
                 m_SelLeft = m_SelTop = m_SelRight = m_SelBottom = 0;
+            ShareSelection();
             Invalidate();
         }
 

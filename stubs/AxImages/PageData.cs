@@ -48,6 +48,8 @@ namespace AxImagesLib
         internal string m_PageName = "";
         internal int m_LastError;
         internal int m_XDpi = 96, m_YDpi = 96;
+        /// <summary>The selection of the view the page is bound to (Left, Top, Right, Bottom), put here by the view; null when there is none.</summary>
+        internal int[] m_Selection;
 
         /// <summary>Sets LastError and returns the exception that the failing member throws.</summary>
         internal COMException Fail(int facility, int code)
