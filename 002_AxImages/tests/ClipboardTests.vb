@@ -2,7 +2,8 @@ Imports Xunit
 Imports AxImagesLib
 
 ''' <summary>
-''' Edit > Copy page to clipboard / Create page from clipboard and the Tests menu's pixel, page DC,
+''' Edit > Copy page to clipboard / Create page from clipboard (through the system clipboard, as
+''' another program such as xclip sees it) and the Tests menu's pixel, page DC,
 ''' palette and HBITMAP items, on the main window's first page (300 x 200 of &amp;HCCFFCC).
 ''' </summary>
 Public Class ClipboardTests
@@ -27,43 +28,75 @@ Public Class ClipboardTests
         page.SetPixel(x, y, 0UI, AXC_ColorFlags.AXI_Color_Nearest)
     End Sub
 
+    ' Runs xclip on the CLIPBOARD selection, as another program would; its output.
+    Private Shared Function Xclip(ByVal arguments As String) As Byte()
+        Dim info As New Diagnostics.ProcessStartInfo("xclip", "-selection clipboard " & arguments)
+        info.UseShellExecute = False
+        ' Its own output pipes, which the copying xclip keeps in the background.
+        info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
+        Using run As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Dim output As New IO.MemoryStream()
+            If arguments.StartsWith("-o") Then run.StandardOutput.BaseStream.CopyTo(output)
+            run.WaitForExit()
+            Return output.ToArray()
+        End Using
+    End Function
+
+    ' The clipboard's BMP as another program reads it: width, height and two pixels (RGB).
+    Private Shared Function ClipboardBmp(ByVal x As Integer, ByVal y As Integer) As Integer()
+        Using bmp As New Bitmap(New IO.MemoryStream(Xclip("-o -t image/bmp")))
+            Return {bmp.Width, bmp.Height, bmp.GetPixel(0, 0).ToArgb() And &HFFFFFF, bmp.GetPixel(x, y).ToArgb() And &HFFFFFF}
+        End Using
+    End Function
+
     <Fact>
-    Public Sub CopyToClipboard_TheSelectionOrThePage_CreatePageFromClipboard_ReadsItBack()
+    Public Sub CopyToClipboard_TheSelectionOrThePage_IsReadByOtherPrograms()
         OnMain(Sub(main)
                    SetBlack(SelectedPage(main), 10, 10)
                    SelectedViewer(main).SetSelRect(10, 10, 30, 20)
                    main.mnuEdit_CopyToClip.PerformClick()
-                   main.mnuEdit_FromClip.PerformClick()
-                   Dim page As AxPage = LastPage(main)
-                   Assert.Equal(2, main.tabControl.TabPages.Count)
-                   Assert.Equal({20, 10, 0, &HCCFFCC}, {page.Width, page.Height, CInt(Pixel(page, 0, 0)), CInt(Pixel(page, 19, 9))})
+                   Assert.Equal({20, 10, 0, &HCCFFCC}, ClipboardBmp(19, 9))
 
-                   main.tabControl.SelectedIndex = 0
                    SelectedViewer(main).SetSelRect(0, 0, 0, 0)
                    main.mnuEdit_CopyToClip.PerformClick()
-                   main.mnuEdit_FromClip.PerformClick()
-                   page = LastPage(main)
-                   Assert.Equal({300, 200, 0, &HCCFFCC}, {page.Width, page.Height, CInt(Pixel(page, 10, 10)), CInt(Pixel(page, 299, 199))})
+                   Assert.Equal({300, 200, &HCCFFCC, 0}, ClipboardBmp(10, 10))
                End Sub)
     End Sub
 
-    ' Enabled while anything owns the clipboard; text there is no page and gives the component's error.
     <Fact>
-    Public Sub CreatePageFromClipboard_EnabledOnlyWithAClipboard_TextGivesTheError()
+    Public Sub CreatePageFromClipboard_TakesAnImageThatAnotherProgramOffers()
+        Dim png As String = IO.Path.Combine(TempFolder(), "offered.png")
+        Using bmp As New Bitmap(7, 5)
+            bmp.SetPixel(3, 2, Color.FromArgb(255, 0, 0, 255))
+            bmp.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        Xclip("-t image/png -i " & png)
         OnMain(Sub(main)
-                   Clipboard.Clear()
-                   Pump()
                    main.mnuEdit.PerformSelect()
-                   Assert.False(main.mnuEdit_FromClip.Enabled)
+                   Assert.True(main.mnuEdit_FromClip.Enabled)
+                   main.mnuEdit_FromClip.PerformClick()
+                   Dim page As AxPage = LastPage(main)
+                   Assert.Equal(2, main.tabControl.TabPages.Count)
+                   Assert.Equal({7, 5, &HFF0000}, {page.Width, page.Height, CInt(Pixel(page, 3, 2))})
+               End Sub)
+    End Sub
+
+    ' Text on the clipboard is no image: the item is disabled, and says so when clicked.
+    <Fact>
+    Public Sub CreatePageFromClipboard_EnabledOnlyWithAnImage()
+        OnMain(Sub(main)
                    main.mnuEdit_CopyToClip.PerformClick()
                    main.mnuEdit.PerformSelect()
                    Assert.True(main.mnuEdit_FromClip.Enabled)
 
                    Clipboard.SetText("not an image")
                    Pump()
+                   main.mnuEdit.PerformSelect()
+                   Assert.False(main.mnuEdit_FromClip.Enabled)
                    Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"))
                    main.mnuEdit_FromClip.PerformClick()
-                   Assert.Equal("AxImages error 0x80030006", box.Message)
+                   Assert.Equal("The clipboard is empty!", box.Message)
                    Assert.Equal(1, main.tabControl.TabPages.Count)
                End Sub)
     End Sub

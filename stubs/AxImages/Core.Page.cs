@@ -6,16 +6,15 @@ namespace AxImagesLib
 {
     using System;
     using System.Collections.Generic;
+    using System.ComponentModel;
+    using System.Diagnostics;
     using System.Drawing;
     using System.IO;
     using System.Runtime.InteropServices;
-    using System.Windows.Forms;
+    using System.Threading.Tasks;
 
     public partial class AxPageClass
     {
-        /// <summary>Name of the private clipboard format that carries a page as the bytes of a BMP file (the CF_DIB of this stand-in).</summary>
-        internal const string ClipboardFormat = "AxImagesLib.DIB";
-
         /// <summary>File-format parameters kept with the page (copied by CopyFormatParamsFrom).</summary>
         internal Dictionary<int, object> m_FormatParams = new Dictionary<int, object>();
         /// <summary>Palette of a gray page once it was set (256 entries, 0xFFRRGGBB); null = the gray ramp.</summary>
@@ -337,45 +336,75 @@ namespace AxImagesLib
             m_Pixels[i] = (HasAlpha(m_Format) ? m_Pixels[i] & 0xFF000000 : 0xFF000000) | (c & 0xFFFFFF);
         }
 
-        /// <summary>Puts the rectangle on the clipboard as a DIB (the bytes of a BMP file in this stand-in's own format).</summary>
+        /// <summary>
+        /// Puts the rectangle on the X11 CLIPBOARD selection as image/bmp, the DIB's counterpart there.
+        /// xclip takes the selection once it has read the bytes and serves them from a process of its
+        /// own, so other programs can paste them, also after this one ends; a new owner empties the
+        /// clipboard.
+        /// </summary>
         public virtual partial void CopyToClipboard(AXC_CopyClipboard ImType, int Left, int Top, int Right, int Bottom)
         {
             AxPageClass part = CopyRect(Left, Top, Right, Bottom);
             MemoryStream bmp = new MemoryStream();
             using (Bitmap bitmap = PageCodec.ToBitmap(part, false, null))
                 bitmap.Save(bmp, System.Drawing.Imaging.ImageFormat.Bmp);
-            bmp.Position = 0;
-            try
-            {
-                if (((int)ImType & (int)AXC_CopyClipboard.AXI_CopyClipboard_EmptyClipboard) != 0)
-                    Clipboard.Clear();
-                DataObject data = new DataObject();
-                data.SetData(ClipboardFormat, false, bmp);
-                Clipboard.SetDataObject(data, true);
-                // A round trip to the X server: the selection is owned at once (as on Windows), so
-                // IsClipboardFormatAvailable sees it before the message loop runs again.
-                Clipboard.ContainsData(ClipboardFormat);
-            }
-            catch (ExternalException)
-            {
+            if (Xclip("-i -t image/bmp", bmp.ToArray()) == null)
                 throw Fail(AxErrors.FacilityClipboard, AxErrors.WriteFailed);
-            }
             Ok();
         }
 
-        /// <summary>A page from the clipboard: this stand-in's DIB, else any image another program put there; null if there is none.</summary>
+        /// <summary>A page from the image/bmp or image/png that the CLIPBOARD selection's owner offers; null if there is none.</summary>
         internal static AxPageClass FromClipboard()
         {
-            IDataObject data = Clipboard.GetDataObject();
-            Stream bmp = data == null ? null : data.GetData(ClipboardFormat) as Stream;
-            if (bmp != null)
+            foreach (string type in new[] { "image/bmp", "image/png" })
             {
-                bmp.Position = 0;
-                using (Image image = Image.FromStream(bmp))
-                    return PageCodec.Decode(image, null, "", null)[0];
+                byte[] bytes = Xclip("-o -t " + type, null);
+                if (bytes != null && bytes.Length > 0)
+                    using (Image image = Image.FromStream(new MemoryStream(bytes)))
+                        return PageCodec.Decode(image, null, "", null)[0];
             }
-            using (Image image = Clipboard.GetImage())
-                return image == null ? null : PageCodec.Decode(image, null, "", null)[0];
+            return null;
+        }
+
+        /// <summary>
+        /// Runs xclip on the CLIPBOARD selection, with input on its standard input (to copy) or none
+        /// (to read): what it printed, or null when it failed, is missing, or took over 3 s (an owner
+        /// that does not answer, such as this program's own text clipboard while it waits here).
+        /// </summary>
+        private static byte[] Xclip(string arguments, byte[] input)
+        {
+            ProcessStartInfo info = new ProcessStartInfo("xclip", "-selection clipboard " + arguments);
+            info.UseShellExecute = false;
+            // The copying xclip stays on in the background: with this program's own output it would
+            // keep a pipe that this program writes into open, so it gets pipes of its own, never read.
+            info.RedirectStandardInput = input != null;
+            info.RedirectStandardOutput = info.RedirectStandardError = true;
+            try
+            {
+                using (Process xclip = Process.Start(info))
+                {
+                    MemoryStream output = new MemoryStream();
+                    Task read = Task.FromResult(0);
+                    if (input != null)
+                    {
+                        xclip.StandardInput.BaseStream.Write(input, 0, input.Length);
+                        xclip.StandardInput.Close();
+                    }
+                    else
+                        read = xclip.StandardOutput.BaseStream.CopyToAsync(output);
+                    if (!xclip.WaitForExit(3000))
+                    {
+                        xclip.Kill();
+                        return null;
+                    }
+                    read.Wait();
+                    return xclip.ExitCode == 0 ? output.ToArray() : null;
+                }
+            }
+            catch (Exception e) when (e is Win32Exception || e is IOException)
+            {
+                return null;
+            }
         }
 
         /// <summary>

@@ -1,6 +1,7 @@
 /* Stand-in for user32.dll: the functions the demos call. IsClipboardFormatAvailable answers from
- * the X11 CLIPBOARD selection (Mono's WinForms clipboard owns it once the program copies) and the
- * targets its owner offers; DrawText draws into a page DC of the gdi32 stand-in through cairo. */
+ * the targets that the owner of the X11 CLIPBOARD selection offers (xclip, for a page the AxImages
+ * stand-in copied, or any other program); DrawText draws into a page DC of the gdi32 stand-in
+ * through cairo. */
 #include <math.h>
 #include <poll.h>
 #include <stdlib.h>
@@ -25,13 +26,11 @@
 static Display *display;
 static Window window;                    /* unmapped; receives the owner's list of targets */
 
-/* Whether an X target carries an image (Mono offers PIXMAP and BITMAP for an image; the component
- * stand-in's page goes under its own format name) or text. */
+/* Whether an X target carries an image that the AxImages stand-in reads from the clipboard, or text. */
 static int offers(const char *target, int image)
 {
     if (image)
-        return !strcmp(target, "image/bmp") || !strcmp(target, "image/x-bmp") || !strcmp(target, "image/png")
-            || !strcmp(target, "PIXMAP") || !strcmp(target, "BITMAP") || !strcmp(target, "AxImagesLib.DIB");
+        return !strcmp(target, "image/bmp") || !strcmp(target, "image/png");
     return !strcmp(target, "UTF8_STRING") || !strcmp(target, "STRING") || !strcmp(target, "TEXT")
         || !strncmp(target, "text/plain", 10);
 }
@@ -44,7 +43,8 @@ static long milliseconds(void)
 }
 
 /* Asks the CLIPBOARD owner for its targets (200 ms at most). An owner that does not answer in time
- * (this very process, whose message loop waits for this call) is taken to offer the format. */
+ * (this very process, whose message loop waits for this call, holding text that Mono's WinForms
+ * clipboard took) is taken to offer text but no image. */
 int IsClipboardFormatAvailable(int format)
 {
     Atom clipboard, property, type, *targets = NULL;
@@ -77,7 +77,7 @@ int IsClipboardFormatAvailable(int format)
     while (!XCheckTypedWindowEvent(display, window, SelectionNotify, &event)) {
         long left = deadline - milliseconds();
         if (left <= 0)
-            return 1;
+            return !image;
         poll(&fd, 1, (int)left);
     }
     if (event.xselection.property == None)
