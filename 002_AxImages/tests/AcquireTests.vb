@@ -30,34 +30,24 @@ Public Class AcquireTests
     <InlineData("mnuFile_Twain")>
     <InlineData("mnuFile_WIA")>
     Public Sub Acquire_OpensTheScannedPage(ByVal item As String)
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
-                      DirectCast(Member(main, item), MenuItem).PerformClick()
-                      Pump(400)
-                      Assert.False(box.Seen, box.Message)
-                      AssertScannedPage(main)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"), 300)
+            DirectCast(Member(main, item), MenuItem).PerformClick()
+            Pump(400)
+            Assert.False(box.Seen, box.Message)
+            AssertScannedPage(main)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub FileMenu_EnablesAcquireWhenTheScannerLibraryLoads()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      main.mnuFile_Twain.Enabled = False
-                      main.mnuFile_WIA.Enabled = False
-                      main.mnuFile.PerformSelect()
-                      Assert.True(main.mnuFile_Twain.Enabled)
-                      Assert.True(main.mnuFile_WIA.Enabled)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            main.mnuFile_Twain.Enabled = False
+            main.mnuFile_WIA.Enabled = False
+            main.mnuFile.PerformSelect()
+            Assert.True(main.mnuFile_Twain.Enabled)
+            Assert.True(main.mnuFile_WIA.Enabled)
+        End Sub)
     End Sub
 
     ''' <summary>
@@ -67,48 +57,38 @@ Public Class AcquireTests
     ''' </summary>
     <Fact>
     Public Sub FailingComponentCall_ShowsSeverityFacilityAndErrorText()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      Dim refusal As DialogWatch = Nothing
-                      Dim report As DialogWatch = Nothing
-                      OnDialog(Sub(d)
-                                   Dim dlg As frmMatrix = DirectCast(d, frmMatrix)
-                                   dlg.txtDivisor.Text = "0"
-                                   refusal = OnDialog(Sub(box)
-                                                          report = OnDialog(Sub(errorBox) PressButton(errorBox, "OK"))
-                                                          PressButton(box, "OK")
-                                                      End Sub)
-                                   dlg.btnOK.PerformClick()
-                               End Sub)
-                      main.mnuFilter_Matrix.PerformClick()
-                      Pump(300)
-                      Assert.Equal("Divisor can't be zero", refusal.Message)
-                      Assert.True(report.Seen)
-                      Assert.Equal("Error [Imaging] : Invalid argument", report.Message)
-                      Assert.Equal(&H80010001, SelectedPage(main).LastError)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            Dim refusal As DialogWatch = Nothing
+            Dim report As DialogWatch = Nothing
+            OnDialog(Sub(d)
+                         Dim dlg As frmMatrix = DirectCast(d, frmMatrix)
+                         dlg.txtDivisor.Text = "0"
+                         refusal = OnDialog(Sub(box)
+                                                report = OnDialog(Sub(errorBox) PressButton(errorBox, "OK"))
+                                                PressButton(box, "OK")
+                                            End Sub)
+                         dlg.btnOK.PerformClick()
+                     End Sub)
+            main.mnuFilter_Matrix.PerformClick()
+            Pump(300)
+            Assert.Equal("Divisor can't be zero", refusal.Message)
+            Assert.True(report.Seen)
+            Assert.Equal("Error [Imaging] : Invalid argument", report.Message)
+            Assert.Equal(&H80010001, SelectedPage(main).LastError)
+        End Sub)
     End Sub
 
     ''' <summary>ShowErrorInfo's branches for codes the library cannot format.</summary>
     <Fact>
     Public Sub ShowErrorInfo_CodesWithoutSeverityOrFacility()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      Dim notOurs As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
-                      frmMain.ShowErrorInfo(main, 5)
-                      Dim unknownFacility As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
-                      frmMain.ShowErrorInfo(main, &H80090001)
-                      Assert.Equal("Not DS Error: 5", notOurs.Message)
-                      Assert.Equal("Unknown facility 9", unknownFacility.Message)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            Dim notOurs As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
+            frmMain.ShowErrorInfo(main, 5)
+            Dim unknownFacility As DialogWatch = OnDialog(Sub(box) PressButton(box, "OK"))
+            frmMain.ShowErrorInfo(main, &H80090001)
+            Assert.Equal("Not DS Error: 5", notOurs.Message)
+            Assert.Equal("Unknown facility 9", unknownFacility.Message)
+        End Sub)
     End Sub
 
 End Class

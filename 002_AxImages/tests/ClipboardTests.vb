@@ -8,17 +8,6 @@ Imports AxImagesLib
 ''' </summary>
 Public Class ClipboardTests
 
-    Private Shared Sub OnMain(ByVal body As Action(Of frmMain))
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      body(main)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
-    End Sub
-
     Private Shared Function LastPage(ByVal main As frmMain) As AxPage
         Dim pages As PagesArray = DirectCast(Member(main, "m_Pages"), PagesArray)
         Return pages(pages.Length - 1)
@@ -52,16 +41,16 @@ Public Class ClipboardTests
 
     <Fact>
     Public Sub CopyToClipboard_TheSelectionOrThePage_IsReadByOtherPrograms()
-        OnMain(Sub(main)
-                   SetBlack(SelectedPage(main), 10, 10)
-                   SelectedViewer(main).SetSelRect(10, 10, 30, 20)
-                   main.mnuEdit_CopyToClip.PerformClick()
-                   Assert.Equal({20, 10, 0, &HCCFFCC}, ClipboardBmp(19, 9))
+        WithMain(Sub(main)
+            SetBlack(SelectedPage(main), 10, 10)
+            SelectedViewer(main).SetSelRect(10, 10, 30, 20)
+            main.mnuEdit_CopyToClip.PerformClick()
+            Assert.Equal({20, 10, 0, &HCCFFCC}, ClipboardBmp(19, 9))
 
-                   SelectedViewer(main).SetSelRect(0, 0, 0, 0)
-                   main.mnuEdit_CopyToClip.PerformClick()
-                   Assert.Equal({300, 200, &HCCFFCC, 0}, ClipboardBmp(10, 10))
-               End Sub)
+            SelectedViewer(main).SetSelRect(0, 0, 0, 0)
+            main.mnuEdit_CopyToClip.PerformClick()
+            Assert.Equal({300, 200, &HCCFFCC, 0}, ClipboardBmp(10, 10))
+        End Sub)
     End Sub
 
     <Fact>
@@ -72,70 +61,70 @@ Public Class ClipboardTests
             bmp.Save(png, Imaging.ImageFormat.Png)
         End Using
         Xclip("-t image/png -i " & png)
-        OnMain(Sub(main)
-                   main.mnuEdit.PerformSelect()
-                   Assert.True(main.mnuEdit_FromClip.Enabled)
-                   main.mnuEdit_FromClip.PerformClick()
-                   Dim page As AxPage = LastPage(main)
-                   Assert.Equal(2, main.tabControl.TabPages.Count)
-                   Assert.Equal({7, 5, &HFF0000}, {page.Width, page.Height, CInt(Pixel(page, 3, 2))})
-               End Sub)
+        WithMain(Sub(main)
+            main.mnuEdit.PerformSelect()
+            Assert.True(main.mnuEdit_FromClip.Enabled)
+            main.mnuEdit_FromClip.PerformClick()
+            Dim page As AxPage = LastPage(main)
+            Assert.Equal(2, main.tabControl.TabPages.Count)
+            Assert.Equal({7, 5, &HFF0000}, {page.Width, page.Height, CInt(Pixel(page, 3, 2))})
+        End Sub)
     End Sub
 
     ' Text on the clipboard is no image: the item is disabled, and says so when clicked.
     <Fact>
     Public Sub CreatePageFromClipboard_EnabledOnlyWithAnImage()
-        OnMain(Sub(main)
-                   main.mnuEdit_CopyToClip.PerformClick()
-                   main.mnuEdit.PerformSelect()
-                   Assert.True(main.mnuEdit_FromClip.Enabled)
+        WithMain(Sub(main)
+            main.mnuEdit_CopyToClip.PerformClick()
+            main.mnuEdit.PerformSelect()
+            Assert.True(main.mnuEdit_FromClip.Enabled)
 
-                   Clipboard.SetText("not an image")
-                   Pump()
-                   main.mnuEdit.PerformSelect()
-                   Assert.False(main.mnuEdit_FromClip.Enabled)
-                   Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"))
-                   main.mnuEdit_FromClip.PerformClick()
-                   Assert.Equal("The clipboard is empty!", box.Message)
-                   Assert.Equal(1, main.tabControl.TabPages.Count)
-               End Sub)
+            Clipboard.SetText("not an image")
+            Pump()
+            main.mnuEdit.PerformSelect()
+            Assert.False(main.mnuEdit_FromClip.Enabled)
+            Dim box As DialogWatch = OnDialog(Sub(d) PressButton(d, "OK"))
+            main.mnuEdit_FromClip.PerformClick()
+            Assert.Equal("The clipboard is empty!", box.Message)
+            Assert.Equal(1, main.tabControl.TabPages.Count)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub PixelOperations_MirrorsTheRightHalfIntoTheLeft()
-        OnMain(Sub(main)
-                   Dim page As AxPage = SelectedPage(main)
-                   SetBlack(page, 299, 5)
-                   SetBlack(page, 1, 6)
-                   main.mnuTest_PixOper.PerformClick()
-                   Assert.Equal({0UI, 0UI, &HCCFFCCUI}, {Pixel(page, 0, 5), Pixel(page, 299, 5), Pixel(page, 1, 6)})
-               End Sub)
+        WithMain(Sub(main)
+            Dim page As AxPage = SelectedPage(main)
+            SetBlack(page, 299, 5)
+            SetBlack(page, 1, 6)
+            main.mnuTest_PixOper.PerformClick()
+            Assert.Equal({0UI, 0UI, &HCCFFCCUI}, {Pixel(page, 0, 5), Pixel(page, 299, 5), Pixel(page, 1, 6)})
+        End Sub)
     End Sub
 
     ' DT_CENTER | DT_SINGLELINE in the page's rectangle: one centred line at the top in &H646464,
     ' capitals of a 20 pt (27 pixel) font, and no ink below that line.
     <Fact>
     Public Sub PageDCDrawing_DrawsTheTextCentredAtTheTop()
-        OnMain(Sub(main)
-                   main.mnuTest_PageDCDraw.PerformClick()
-                   Dim page As AxPage = SelectedPage(main)
-                   Dim left As Integer = 300, right As Integer = -1, top As Integer = 200, bottom As Integer = -1, inkBottom As Integer = -1
-                   For y As Integer = 0 To 199
-                       For x As Integer = 0 To 299
-                           Dim c As UInteger = Pixel(page, x, y)
-                           If c <> &HCCFFCCUI Then inkBottom = y
-                           If c = &H646464UI Then
-                               left = Math.Min(left, x) : right = Math.Max(right, x)
-                               top = Math.Min(top, y) : bottom = Math.Max(bottom, y)
-                           End If
-                       Next
-                   Next
-                   Assert.InRange(top, 0, 10)
-                   Assert.InRange(bottom - top + 1, 17, 27)
-                   Assert.InRange(left + right - 299, -6, 6)
-                   Assert.InRange(right - left, 150, 299)
-                   Assert.InRange(inkBottom, bottom, 35)
-               End Sub)
+        WithMain(Sub(main)
+            main.mnuTest_PageDCDraw.PerformClick()
+            Dim page As AxPage = SelectedPage(main)
+            Dim left As Integer = 300, right As Integer = -1, top As Integer = 200, bottom As Integer = -1, inkBottom As Integer = -1
+            For y As Integer = 0 To 199
+                For x As Integer = 0 To 299
+                    Dim c As UInteger = Pixel(page, x, y)
+                    If c <> &HCCFFCCUI Then inkBottom = y
+                    If c = &H646464UI Then
+                        left = Math.Min(left, x) : right = Math.Max(right, x)
+                        top = Math.Min(top, y) : bottom = Math.Max(bottom, y)
+                    End If
+                Next
+            Next
+            Assert.InRange(top, 0, 10)
+            Assert.InRange(bottom - top + 1, 17, 27)
+            Assert.InRange(left + right - 299, -6, 6)
+            Assert.InRange(right - left, 150, 299)
+            Assert.InRange(inkBottom, bottom, 35)
+        End Sub)
     End Sub
 
     ' Two white pixels and one black: the 8-bit palette is ordered by use (&HCCFFCC, white,
@@ -144,41 +133,41 @@ Public Class ClipboardTests
     <InlineData("mnuTest_PaletteOper")>
     <InlineData("mnuTest_PaletteOper2")>
     Public Sub PaletteOperations_ReverseThePalette(ByVal item As String)
-        OnMain(Sub(main)
-                   Dim page As AxPage = SelectedPage(main)
-                   SetBlack(page, 0, 0)
-                   page.SetPixel(1, 0, &HFFFFFFUI, AXC_ColorFlags.AXI_Color_Nearest)
-                   page.SetPixel(2, 0, &HFFFFFFUI, AXC_ColorFlags.AXI_Color_Nearest)
-                   DirectCast(Member(main, item), MenuItem).PerformClick()
-                   Assert.Equal(AXC_PageFormat.AXI_PageFormat_8Indexed, page.Format)
-                   Assert.Equal({0, &HFFFFFF, &HCCFFCC}, DirectCast(page.Palette, Integer()))
-                   Assert.Equal({&HCCFFCCUI, &HFFFFFFUI, 0UI}, {Pixel(page, 0, 0), Pixel(page, 1, 0), Pixel(page, 5, 5)})
-               End Sub)
+        WithMain(Sub(main)
+            Dim page As AxPage = SelectedPage(main)
+            SetBlack(page, 0, 0)
+            page.SetPixel(1, 0, &HFFFFFFUI, AXC_ColorFlags.AXI_Color_Nearest)
+            page.SetPixel(2, 0, &HFFFFFFUI, AXC_ColorFlags.AXI_Color_Nearest)
+            DirectCast(Member(main, item), MenuItem).PerformClick()
+            Assert.Equal(AXC_PageFormat.AXI_PageFormat_8Indexed, page.Format)
+            Assert.Equal({0, &HFFFFFF, &HCCFFCC}, DirectCast(page.Palette, Integer()))
+            Assert.Equal({&HCCFFCCUI, &HFFFFFFUI, 0UI}, {Pixel(page, 0, 0), Pixel(page, 1, 0), Pixel(page, 5, 5)})
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub OptimizePalette_DropsTheUnusedEntry()
-        OnMain(Sub(main)
-                   SetBlack(SelectedPage(main), 0, 0)
-                   main.mnuImage_Convert_8Indexed.PerformClick()
-                   Dim page As AxPage = SelectedPage(main)
-                   page.SetPixel(0, 0, &HCCFFCCUI, AXC_ColorFlags.AXI_Color_Nearest)
-                   Assert.Equal(2, page.PaletteSize)
-                   main.mnuTest_OptimizePalette.PerformClick()
-                   Assert.Equal({&HCCFFCC}, DirectCast(page.Palette, Integer()))
-                   Assert.Equal(&HCCFFCCUI, Pixel(page, 0, 0))
-               End Sub)
+        WithMain(Sub(main)
+            SetBlack(SelectedPage(main), 0, 0)
+            main.mnuImage_Convert_8Indexed.PerformClick()
+            Dim page As AxPage = SelectedPage(main)
+            page.SetPixel(0, 0, &HCCFFCCUI, AXC_ColorFlags.AXI_Color_Nearest)
+            Assert.Equal(2, page.PaletteSize)
+            main.mnuTest_OptimizePalette.PerformClick()
+            Assert.Equal({&HCCFFCC}, DirectCast(page.Palette, Integer()))
+            Assert.Equal(&HCCFFCCUI, Pixel(page, 0, 0))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub HBitmapOperations_ShowTheSelectionAsANewPage()
-        OnMain(Sub(main)
-                   SetBlack(SelectedPage(main), 10, 10)
-                   SelectedViewer(main).SetSelRect(10, 10, 50, 40)
-                   main.mnuTest_HBITMAP_Op.PerformClick()
-                   Dim shown As AxPage = DirectCast(Member(SelectedViewer(main), "m_Page"), AxPage)
-                   Assert.Equal({40, 30, 0, &HCCFFCC}, {shown.Width, shown.Height, CInt(Pixel(shown, 0, 0)), CInt(Pixel(shown, 39, 29))})
-               End Sub)
+        WithMain(Sub(main)
+            SetBlack(SelectedPage(main), 10, 10)
+            SelectedViewer(main).SetSelRect(10, 10, 50, 40)
+            main.mnuTest_HBITMAP_Op.PerformClick()
+            Dim shown As AxPage = DirectCast(Member(SelectedViewer(main), "m_Page"), AxPage)
+            Assert.Equal({40, 30, 0, &HCCFFCC}, {shown.Width, shown.Height, CInt(Pixel(shown, 0, 0)), CInt(Pixel(shown, 39, 29))})
+        End Sub)
     End Sub
 
 End Class

@@ -32,103 +32,78 @@ Public Class FilterMenuTests
     <InlineData("mnuFilter_EmbossLossy", 0, 0, 0)>
     <InlineData("mnuFilter_EdgeDetect", 127, 255, 127)>
     Public Sub StandardMatrixFilter(ByVal item As String, ByVal atDot As Integer, ByVal above As Integer, ByVal far As Integer)
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      SelectedPage(main).SetPixel(150, 100, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
-                      DirectCast(Member(main, item), MenuItem).PerformClick()
-                      Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                      Assert.Equal({atDot, above, far}, {Red(page, 150, 100), Red(page, 150, 99), Red(page, 20, 20)})
-                      Assert.True(main.mnuEdit_undo.Enabled)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            SelectedPage(main).SetPixel(150, 100, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
+            DirectCast(Member(main, item), MenuItem).PerformClick()
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({atDot, above, far}, {Red(page, 150, 100), Red(page, 150, 99), Red(page, 20, 20)})
+            Assert.True(main.mnuEdit_undo.Enabled)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Mosaic_SimpleTakesTheCellsFirstPixel_ExtendedItsMean()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      SelectedPage(main).SetPixel(144, 96, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
-                      Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
-                      main.mnuFilter_Mosaic.PerformClick()
-                      Assert.Equal("Mosaic options", watch.Caption)
-                      ' Default 8 x 8 cells: the cell 144..151 x 96..103 takes its first pixel.
-                      Assert.Equal({0, 204}, {Red(SelectedPage(main), 151, 103), Red(SelectedPage(main), 152, 103)})
+        WithMain(Sub(main)
+            SelectedPage(main).SetPixel(144, 96, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
+            Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
+            main.mnuFilter_Mosaic.PerformClick()
+            Assert.Equal("Mosaic options", watch.Caption)
+            ' Default 8 x 8 cells: the cell 144..151 x 96..103 takes its first pixel.
+            Assert.Equal({0, 204}, {Red(SelectedPage(main), 151, 103), Red(SelectedPage(main), 152, 103)})
 
-                      SelectedPage(main).SetPixel(0, 0, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
-                      OnDialog(Sub(f)
-                                   DirectCast(f, frmMosaic).chkExtended.Checked = True
-                                   PressButton(f, "OK")
-                               End Sub)
-                      main.mnuFilter_Mosaic.PerformClick()
-                      Assert.Equal((63 * 204 + 32) \ 64, Red(SelectedPage(main), 7, 7))
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+            SelectedPage(main).SetPixel(0, 0, 0UI, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
+            OnDialog(Sub(f)
+                         DirectCast(f, frmMosaic).chkExtended.Checked = True
+                         PressButton(f, "OK")
+                     End Sub)
+            main.mnuFilter_Mosaic.PerformClick()
+            Assert.Equal((63 * 204 + 32) \ 64, Red(SelectedPage(main), 7, 7))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Noise_ChangesPixelsWithinTheLevel()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      OnDialog(Sub(f)
-                                   DirectCast(f, frmNoise).udNoise.Value = 20
-                                   PressButton(f, "OK")
-                               End Sub)
-                      main.mnuFilter_Noise.PerformClick()
-                      Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                      Dim changed As Integer = 0
-                      For y As Integer = 0 To 29
-                          For x As Integer = 0 To 29
-                              Dim c As UInteger = Pixel(page, x, y)
-                              If c <> &HCCFFCCUI Then changed += 1
-                              Assert.InRange(CInt(c And &HFF), 204 - 20, 204 + 20)
-                              Assert.InRange(CInt((c >> 8) And &HFF), 255 - 20, 255)
-                          Next
-                      Next
-                      Assert.True(changed > 450, changed & " of 900 changed")
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            OnDialog(Sub(f)
+                         DirectCast(f, frmNoise).udNoise.Value = 20
+                         PressButton(f, "OK")
+                     End Sub)
+            main.mnuFilter_Noise.PerformClick()
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Dim changed As Integer = 0
+            For y As Integer = 0 To 29
+                For x As Integer = 0 To 29
+                    Dim c As UInteger = Pixel(page, x, y)
+                    If c <> &HCCFFCCUI Then changed += 1
+                    Assert.InRange(CInt(c And &HFF), 204 - 20, 204 + 20)
+                    Assert.InRange(CInt((c >> 8) And &HFF), 255 - 20, 255)
+                Next
+            Next
+            Assert.True(changed > 450, changed & " of 900 changed")
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub DustAndScratch_RemovesTheDotKeepsTheBlock()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      DotAndBlock(SelectedPage(main))
-                      Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
-                      main.mnuFilter_Dust.PerformClick()
-                      Assert.True(watch.Seen)
-                      Assert.Equal({204, 0}, {Red(SelectedPage(main), 150, 100), Red(SelectedPage(main), 52, 52)})
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            DotAndBlock(SelectedPage(main))
+            Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
+            main.mnuFilter_Dust.PerformClick()
+            Assert.True(watch.Seen)
+            Assert.Equal({204, 0}, {Red(SelectedPage(main), 150, 100), Red(SelectedPage(main), 52, 52)})
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Median_RemovesTheDotAndTheBlocksCorner()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      DotAndBlock(SelectedPage(main))
-                      Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
-                      main.mnuFilter_Median.PerformClick()
-                      Assert.True(watch.Seen)
-                      Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                      Assert.Equal({204, 204, 0}, {Red(page, 150, 100), Red(page, 50, 50), Red(page, 52, 52)})
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            DotAndBlock(SelectedPage(main))
+            Dim watch As DialogWatch = OnDialog(Sub(f) PressButton(f, "OK"))
+            main.mnuFilter_Median.PerformClick()
+            Assert.True(watch.Seen)
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({204, 204, 0}, {Red(page, 150, 100), Red(page, 50, 50), Red(page, 52, 52)})
+        End Sub)
     End Sub
 
     ' On an 8 bpp alpha RGB page a transparent dot is filled in only when the dialog asks for the alpha channel.
@@ -136,90 +111,70 @@ Public Class FilterMenuTests
     <InlineData("mnuFilter_Dust")>
     <InlineData("mnuFilter_Median")>
     Public Sub DustAndMedian_ProcessAlphaChannel(ByVal item As String)
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      main.mnuImage_Convert_8alphaRgb.PerformClick()
-                      Dim alphaAtDot As New List(Of Integer)
-                      For Each alpha As Boolean In {False, True}
-                          Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                          page.FillChannel(AxImagesLib.AXC_Channel.AXI_Channel_A, 0, 150, 100, 151, 101)
-                          OnDialog(Sub(f)
-                                       DirectCast(Member(f, "chkAlpha"), CheckBox).Checked = alpha
-                                       PressButton(f, "OK")
-                                   End Sub)
-                          DirectCast(Member(main, item), MenuItem).PerformClick()
-                          page = SelectedPage(main)
-                          page.CopyChannel(AxImagesLib.AXC_Channel.AXI_Channel_R, page, AxImagesLib.AXC_Channel.AXI_Channel_A, 150, 100, 151, 101, 150, 100)
-                          alphaAtDot.Add(Red(page, 150, 100))
-                      Next
-                      Assert.Equal({0, 255}, alphaAtDot)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            main.mnuImage_Convert_8alphaRgb.PerformClick()
+            Dim alphaAtDot As New List(Of Integer)
+            For Each alpha As Boolean In {False, True}
+                Dim page As AxImagesLib.AxPage = SelectedPage(main)
+                page.FillChannel(AxImagesLib.AXC_Channel.AXI_Channel_A, 0, 150, 100, 151, 101)
+                OnDialog(Sub(f)
+                             DirectCast(Member(f, "chkAlpha"), CheckBox).Checked = alpha
+                             PressButton(f, "OK")
+                         End Sub)
+                DirectCast(Member(main, item), MenuItem).PerformClick()
+                page = SelectedPage(main)
+                page.CopyChannel(AxImagesLib.AXC_Channel.AXI_Channel_R, page, AxImagesLib.AXC_Channel.AXI_Channel_A, 150, 100, 151, 101, 150, 100)
+                alphaAtDot.Add(Red(page, 150, 100))
+            Next
+            Assert.Equal({0, 255}, alphaAtDot)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Despeckle_RemovesOnlyTheDot()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      DotAndBlock(SelectedPage(main))
-                      main.mnuFilter_Despecle.PerformClick()
-                      Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                      Assert.Equal({204, 0, 0}, {Red(page, 150, 100), Red(page, 50, 50), Red(page, 52, 52)})
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            DotAndBlock(SelectedPage(main))
+            main.mnuFilter_Despecle.PerformClick()
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({204, 0, 0}, {Red(page, 150, 100), Red(page, 50, 50), Red(page, 52, 52)})
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Matrix_PreviewThenOK_InvertsThePage()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      Dim previewRed As Integer = -1, sourceRed As Integer = -1
-                      Dim watch As DialogWatch = OnDialog(Sub(f)
-                                                              Dim m As frmMatrix = DirectCast(f, frmMatrix)
-                                                              m.txtcoeff5.Text = "-1"
-                                                              m.txtOffset.Text = "255"
-                                                              PressButton(f, "Preview")
-                                                              previewRed = Red(DirectCast(Member(m, "m_Bounded"), AxImagesLib.AxPage), 0, 0)
-                                                              sourceRed = Red(DirectCast(Member(m, "m_Page"), AxImagesLib.AxPage), 0, 0)
-                                                              PressButton(f, "OK")
-                                                          End Sub)
-                      main.mnuFilter_Matrix.PerformClick()
-                      Assert.Null(watch.Failure)
-                      Assert.Equal({51, 204}, {previewRed, sourceRed})
-                      Assert.Equal(&H330033UI, Pixel(SelectedPage(main), 0, 0) And &HFFFFFFUI)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+        WithMain(Sub(main)
+            Dim previewRed As Integer = -1, sourceRed As Integer = -1
+            Dim watch As DialogWatch = OnDialog(Sub(f)
+                                                    Dim m As frmMatrix = DirectCast(f, frmMatrix)
+                                                    m.txtcoeff5.Text = "-1"
+                                                    m.txtOffset.Text = "255"
+                                                    PressButton(f, "Preview")
+                                                    previewRed = Red(DirectCast(Member(m, "m_Bounded"), AxImagesLib.AxPage), 0, 0)
+                                                    sourceRed = Red(DirectCast(Member(m, "m_Page"), AxImagesLib.AxPage), 0, 0)
+                                                    PressButton(f, "OK")
+                                                End Sub)
+            main.mnuFilter_Matrix.PerformClick()
+            Assert.Null(watch.Failure)
+            Assert.Equal({51, 204}, {previewRed, sourceRed})
+            Assert.Equal(&H330033UI, Pixel(SelectedPage(main), 0, 0) And &HFFFFFFUI)
+        End Sub)
     End Sub
 
     ' The table maps i to i / 4 + 50 for i < 255 and 255 to 0: &HCCFFCC becomes &H650065.
     <Fact>
     Public Sub Table_OnTheSelectionElseTheWholePage()
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      SelectedViewer(main).SetSelRect(10, 10, 20, 20)
-                      main.mnuFilter_Table.PerformClick()
-                      Dim page As AxImagesLib.AxPage = SelectedPage(main)
-                      Assert.Equal({&H650065UI, &H650065UI, &HCCFFCCUI, &HCCFFCCUI},
-                                   {Pixel(page, 10, 10), Pixel(page, 19, 19), Pixel(page, 20, 20), Pixel(page, 9, 9)})
+        WithMain(Sub(main)
+            SelectedViewer(main).SetSelRect(10, 10, 20, 20)
+            main.mnuFilter_Table.PerformClick()
+            Dim page As AxImagesLib.AxPage = SelectedPage(main)
+            Assert.Equal({&H650065UI, &H650065UI, &HCCFFCCUI, &HCCFFCCUI},
+                         {Pixel(page, 10, 10), Pixel(page, 19, 19), Pixel(page, 20, 20), Pixel(page, 9, 9)})
 
-                      SelectedViewer(main).SetSelRect(0, 0, 0, 0)
-                      main.mnuFilter_Table.PerformClick()
-                      page = SelectedPage(main)
-                      Assert.Equal({&H650065UI, &H650065UI}, {Pixel(page, 299, 199), Pixel(page, 0, 0)})
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
+            SelectedViewer(main).SetSelRect(0, 0, 0, 0)
+            main.mnuFilter_Table.PerformClick()
+            page = SelectedPage(main)
+            Assert.Equal({&H650065UI, &H650065UI}, {Pixel(page, 299, 199), Pixel(page, 0, 0)})
+        End Sub)
     End Sub
 
 End Class

@@ -16,17 +16,6 @@ Public Class ImageMenuTests
         DirectCast(Member(main, item), MenuItem).PerformClick()
     End Sub
 
-    Private Shared Sub WithMain(ByVal body As Action(Of frmMain))
-        RunUI(Sub()
-                  Dim main As frmMain = StartMain()
-                  Try
-                      body(main)
-                  Finally
-                      CloseMain(main)
-                  End Try
-              End Sub)
-    End Sub
-
     <Theory>
     <InlineData("mnuImage_Adj_Brightness", -204, 0, 0, &HCCFF00UI)>
     <InlineData("mnuImage_Adj_Contrast", 0, 0, 0, &H808080UI)>

@@ -55,6 +55,18 @@ Public Module TestSupport
         Return main
     End Function
 
+    ''' <summary>Runs body on the UI thread with a fresh main window, closed afterwards.</summary>
+    Public Sub WithMain(ByVal body As Action(Of frmMain))
+        RunUI(Sub()
+                  Dim main As frmMain = StartMain()
+                  Try
+                      body(main)
+                  Finally
+                      CloseMain(main)
+                  End Try
+              End Sub)
+    End Sub
+
     ''' <summary>Closes the main window, as File > Exit does.</summary>
     Public Sub CloseMain(ByVal main As frmMain)
         If Not main.IsDisposed Then main.Close()
