@@ -46,7 +46,7 @@ Public Class PagesArray
 		If (index = -1) Then
 			'add to the end
 			m_Pages.Add(page)
-		Else
+		ElseIf index >= 0 And index <= m_Pages.Count Then
 			'insert at index
 			m_Pages.Insert(index, page)
 		End If

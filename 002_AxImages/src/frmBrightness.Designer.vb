@@ -150,7 +150,7 @@ Partial Class frmBrightness
     Me.trackBar1.Size = New System.Drawing.Size(144, 24)
     Me.trackBar1.TabIndex = 0
     Me.trackBar1.TickStyle = System.Windows.Forms.TickStyle.None
-    Me.trackBar1.Value = 1
+    Me.trackBar1.Value = 0
     '
     'label2
     '

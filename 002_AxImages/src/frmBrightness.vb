@@ -186,21 +186,14 @@ Public Class frmBrightness
         If Not (m_helperPage Is Nothing) Then
           If Marshal.IsComObject(m_helperPage) Then Marshal.ReleaseComObject(m_helperPage)
         End If
-        ' The helper starts as a copy of the current preview, so it must be built before m_Bounded
-        ' is released below.
-        m_Bounded.Clone(m_helperPage, 0, 0, m_Bounded.Width, m_Bounded.Height)
+        ' The helper starts as a copy of the unfiltered source, so no earlier preview's pixels
+        ' stay outside the selection.
+        m_Page.Clone(m_helperPage, 0, 0, m_Page.Width, m_Page.Height)
 
         'Update the bounded page from source 
         m_helperPage.Tile(m_Page, m_sel_left, m_sel_top, m_sel_right, m_sel_bottom, _
           m_sel_left, m_sel_top, m_sel_right, m_sel_bottom, _
           0, 0, 0)
-      End If
-
-      ' Each preview creates a new page, so the previous one is released here before being
-      ' replaced.
-      If Not (m_Bounded Is Nothing) Then
-        If Marshal.IsComObject(m_Bounded) Then Marshal.ReleaseComObject(m_Bounded)
-        m_Bounded = Nothing
       End If
 
       ' Once a helper page has been built, later previews start from it; otherwise they start from
@@ -263,13 +256,31 @@ Public Class frmBrightness
       axViewer.BindToPage(pg)
       axViewer.SetSelRect(m_sel_left, m_sel_top, m_sel_right, m_sel_bottom)
 
+      ' Each preview creates a new page, so the previous one is released only once its
+      ' replacement is built; a failed preview leaves the last good one as NewPage.
+      If Not (m_Bounded Is Nothing) Then
+        If Marshal.IsComObject(m_Bounded) Then Marshal.ReleaseComObject(m_Bounded)
+      End If
       m_Bounded = pg
     Catch ex As Exception
-      If pg.LastError <> AxImagesLib.CUT_ImagesError.CUT_NO_ERROR Then
+      If pg IsNot Nothing AndAlso pg.LastError <> AxImagesLib.CUT_ImagesError.CUT_NO_ERROR Then
         frmMain.ShowErrorInfo(Me, pg.LastError)
+      Else
+        MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
       End If
+      If pg IsNot Nothing AndAlso Marshal.IsComObject(pg) Then Marshal.ReleaseComObject(pg)
     End Try
 
+  End Sub
+
+  ''' <summary>
+  ''' The source copy and the helper page are released when the dialog closes, and the preview
+  ''' too unless OK hands it on as NewPage.
+  ''' </summary>
+  Private Sub frmBrightness_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    If Marshal.IsComObject(m_Page) Then Marshal.ReleaseComObject(m_Page)
+    If m_helperPage IsNot Nothing AndAlso Marshal.IsComObject(m_helperPage) Then Marshal.ReleaseComObject(m_helperPage)
+    If DialogResult <> DialogResult.OK AndAlso m_Bounded IsNot Nothing AndAlso Marshal.IsComObject(m_Bounded) Then Marshal.ReleaseComObject(m_Bounded)
   End Sub
 
   ''' <summary>

@@ -41,15 +41,15 @@ Public Class frmImageInfo
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed
                 lblFormat.Text = "1 bpp indexed"
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray
-                lblFormat.Text = "8 bpp alpha gray"
+                lblFormat.Text = "16 bpp alpha gray"
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Gray
                 lblFormat.Text = "8 bpp gray"
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed
                 lblFormat.Text = "8 bpp indexed"
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB
-                lblFormat.Text = "8 bpp rgb"
+                lblFormat.Text = "24 bpp rgb"
             Case AxImagesLib.AXC_PageFormat.AXI_PageFormat_8ARGB
-                lblFormat.Text = "8 bpp alpha rgb"
+                lblFormat.Text = "32 bpp alpha rgb"
         End Select
 
         If m_Page.IsGrayscale Then

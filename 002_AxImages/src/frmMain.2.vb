@@ -31,7 +31,7 @@ Partial Public Class frmMain
         If disposing Then
             Dim i As Integer = m_Pages.Length
             Do While i > 0
-                If System.Runtime.InteropServices.Marshal.IsComObject(m_Pages(0)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Pages(0))
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_Pages(i - 1)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_Pages(i - 1))
                 i -= 1
             Loop
             ' components stays Nothing when the designer added no components, so it is checked

@@ -69,8 +69,9 @@ Partial Public Class frmMain
 			End If
 			
 			Status = SXC_InitTwain(TwainObj)
-			' A nonzero status means failure.
+			' A nonzero status means failure, and the object is then deleted.
 			If Status Then
+				SXC_DeleteTwainObject(TwainObj)
 				Common.ErrorBox(Me, "Can't Initialize Twain library!")
 				Exit Sub
 			End If
@@ -85,18 +86,21 @@ Partial Public Class frmMain
 			
 			Status = SXC_SelectSourceGUI(TwainObj)
 			If Status Then
+				SXC_DeleteTwainObject(TwainObj)
 				Common.ErrorBox(Me, "Can't Select Data Source!")
 				Exit Sub
 			End If
 			
 			Status = SXC_OpenSource(TwainObj)
 			If Status Then
+				SXC_DeleteTwainObject(TwainObj)
 				Common.ErrorBox(Me, "Can't Open Data Source!")
 				Exit Sub
 			End If
 			
 			Status = SXC_EnableSource(TwainObj, Nothing, True)
 			If Status Then
+				SXC_DeleteTwainObject(TwainObj)
 				Common.ErrorBox(Me, "Can't Enable Source!")
 				Exit Sub
 			End If
@@ -119,12 +123,14 @@ Partial Public Class frmMain
 			
 			Status = SXC_CreateWIAManager(WiaObj)
 			If Status Then
+				SXC_DeleteWiaObject(WiaObj)
 				Common.ErrorBox(Me, "Can't create WIA Manager!")
 				Exit Sub
 			End If
 			
 			Status = SXC_WIASelectDeviceGUI(WiaObj, Me.Handle)
 			If Status Then
+				SXC_DeleteWiaObject(WiaObj)
 				Common.ErrorBox(Me, "Can't Select WIA device!")
 				Exit Sub
 			End If
@@ -132,6 +138,7 @@ Partial Public Class frmMain
 			Me.tag = 2
 			Status = SXC_WIADoTransferGUI(WiaObj, New Get_Data_Func(AddressOf ScanerCallbackFunc), WiaObj, 1, Nothing, 0)
 			If Status Then
+				SXC_DeleteWiaObject(WiaObj)
 				Common.ErrorBox(Me, "Can't do Transfer!")
 				Exit Sub
 			End If
@@ -158,9 +165,10 @@ Partial Public Class frmMain
 			bmfHeader.bfType = 19778
 			bmfHeader.bfReserved1 = 0
 			bmfHeader.bfReserved2 = 0
-			' Pixel data starts after both headers and a 4-byte palette entry per used colour. For
-			' example, with 14- and 40-byte headers and 256 colours, 14 + 40 + 1024 = 1078.
-			bmfHeader.bfOffBits = dwSizeFileHead + dwSizeHead + (bmiHeader.biClrUsed * 4)
+			' Pixel data starts after both headers and a 4-byte palette entry per used colour (0 used
+			' colours at up to 8 bpp means all 2^bits). For example, with 14- and 40-byte headers and
+			' 256 colours, 14 + 40 + 1024 = 1078.
+			bmfHeader.bfOffBits = dwSizeFileHead + dwSizeHead + (If(bmiHeader.biClrUsed = 0 And bmiHeader.biBitCount <= 8, 1 << bmiHeader.biBitCount, bmiHeader.biClrUsed) * 4)
 			bmfHeader.bfSize = bmfHeader.bfOffBits + bmiHeader.biSizeImage
 			Dim pMem1 As IntPtr
 			Dim pMem2 As IntPtr
@@ -180,6 +188,7 @@ Partial Public Class frmMain
 			
 			' A scan replaces the whole image with the single scanned page.
 			If IsImgHavePage Then
+				RemoveAllViewers()
 				RemoveAllTabs()
 			End If
 			
@@ -200,17 +209,18 @@ Partial Public Class frmMain
 			CreateViewers()
 			EnableMenus(True)
 			InitStateArr(0)
-			
-			' The object is deleted only after a non-empty transfer has been loaded.
-			If CInt(Me.Tag) = 1 Then
-				SXC_DeleteTwainObject(userData)
-			Else
-				SXC_DeleteWiaObject(userData)
-			End If   
-			
-			Me.Tag = 0
 		Catch ex As System.Exception
+			Common.ErrorBox(Me, ex.Message)
 		End Try
+		
+		' The object is deleted once a non-empty transfer has been loaded, or has failed to load.
+		If CInt(Me.Tag) = 1 Then
+			SXC_DeleteTwainObject(userData)
+		Else
+			SXC_DeleteWiaObject(userData)
+		End If   
+		
+		Me.Tag = 0
 	End Sub
 	
 	
@@ -384,7 +394,10 @@ Partial Public Class frmMain
 			
 			CreateViewers()
 			EnableMenus(True)
-			InitStateArr(0)
+			' Every page of the file gets its own undo history.
+			For i As Integer = 0 To m_Pages.Length - 1
+				InitStateArr(i)
+			Next
 			
 			If Marshal.IsComObject(imgMan) Then Marshal.ReleaseComObject(imgMan)
 			
@@ -397,6 +410,7 @@ Partial Public Class frmMain
 	Private Sub DoAbout()
 		Dim frmAbout As New frmAbout
 		frmAbout.ShowDialog(Me)
+		frmAbout.Dispose()
 	End Sub
 	
 	Private Sub DoFileSaveImage()
@@ -468,6 +482,7 @@ Partial Public Class frmMain
 		' as a new change is recorded.
 		If (s.pos <> (s.li.Count - 1)) Then
 			While ((s.li.Count - 1) <> s.pos)
+				If Marshal.IsComObject(s.li.Item(s.li.Count - 1)) Then Marshal.ReleaseComObject(s.li.Item(s.li.Count - 1))
 				s.li.RemoveAt(s.li.Count - 1)
 			End While
 			ShowRedo(False)
@@ -623,11 +638,11 @@ Partial Public Class frmMain
 		Dim i As Integer
 		For i = 0 To m_Pages.Length - 1
 			Dim p As AxImagesLib.AxPage = m_Pages.Item(i)
-			' Renumbering stops at the first named page; tabs after it keep their current text.
+			' Named pages keep their name; every unnamed tab is numbered by its place.
 			If p.PageName = "" Then
 				tabControl.TabPages(i).Text = "Page " & (i + 1).ToString
 			Else
-				Exit Sub
+				Continue For
 			End If
 		Next
 	End Sub
@@ -657,9 +672,17 @@ Partial Public Class frmMain
 			' that it is shown and SelectedIndexChanged sets its Undo and Redo.
 			tabControl.Select()
 			tabControl.SelectedIndex = -1
+			Dim tp As TabPage = tabControl.TabPages(ind)
 			tabControl.TabPages.RemoveAt(ind)
 			tabControl.SelectedIndex = Math.Min(ind, tabControl.TabPages.Count - 1)
 			RenameTabs()
+			' The removed tab's undo snapshots are released, and the tab is disposed with its view.
+			If Not tp.Tag Is Nothing Then
+				For Each pg As Object In CType(tp.Tag, State).li
+					If Marshal.IsComObject(pg) Then Marshal.ReleaseComObject(pg)
+				Next
+			End If
+			tp.Dispose()
 		Catch Exp As Exception
 			If Not IsImgHavePage() Then
 				Common.ErrorBox(Me, "Can't remove page because the image is empty!")

@@ -46,8 +46,8 @@ Partial Public Class frmMain
             ReDim g_func(fn_length)
             ReDim b_func(fn_length)
 
-            For i = 0 To &HFF - 1
-                ' For i from 0 to 254, i >> 2 runs 0 to 63. Each entry is therefore 50 to 113,
+            For i = 0 To &HFF
+                ' For i from 0 to 255, i >> 2 runs 0 to 63. Each entry is therefore 50 to 113,
                 ' which stays inside a Byte, so Convert.ToByte cannot overflow.
                 r_func(i) = Convert.ToByte((i >> 2) + &H32)
                 g_func(i) = Convert.ToByte((i >> 2) + &H32)
@@ -800,13 +800,18 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' The exception itself is not shown. The message comes from LastError of the page in the
-    ''' selected tab.
+    ''' The message comes from LastError of the page last read through SelectedPage (not read
+    ''' again, as its own failure comes here); without a page or a page error, the exception's
+    ''' own message is shown.
     ''' </summary>
     Private Overloads Sub ShowErrorInfo(ByVal ex As Exception)
         Dim page As AxImagesLib.AxPage
-        page = SelectedPage
+        page = m_SelectedPage
 
+        If page Is Nothing OrElse page.LastError = 0 Then
+            Common.ErrorBox(Me, ex.Message)
+            Return
+        End If
         ShowErrorInfo(Me, page.LastError)
     End Sub
 

@@ -105,7 +105,13 @@ Public Class frmMatrix
             preview.BindToPage(page)
             m_Bounded = page
         Catch ex As Exception
-            If CType(page, AxImagesLib.IAxPage).LastError <> 0 Then frmMain.ShowErrorInfo(Me, CType(page, AxImagesLib.IAxPage).LastError)
+            If page IsNot Nothing AndAlso CType(page, AxImagesLib.IAxPage).LastError <> 0 Then
+                frmMain.ShowErrorInfo(Me, CType(page, AxImagesLib.IAxPage).LastError)
+            Else
+                MessageBox.Show(Me, ex.Message, "ImageSDKDemo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            ' A clone that failed to filter is never bound, so it is released here.
+            If page IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(page) Then Runtime.InteropServices.Marshal.ReleaseComObject(page)
         End Try
 
     End Sub
@@ -126,11 +132,11 @@ Public Class frmMatrix
     ' Parameters:
     '   None.
     ' Return value:
-    '   None.
+    '   False when a value was refused (a message has been shown).
     ' Comments:
     '   This function extracts the information of filter from controls.
     '------------------------------------------------------------------------------
-    Private Sub GetDataInfo()
+    Private Function GetDataInfo() As Boolean
         Try
             SetCoeff(0, txtcoeff1)
             SetCoeff(1, txtcoeff2)
@@ -145,6 +151,7 @@ Public Class frmMatrix
 
             If divisor = 0 Then
                 MessageBox.Show(Me, "Divisor can't be zero", "ImageSDKDemo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
             Else
                 m_Divisor = divisor
                 m_BaseOffset = Convert.ToInt32(Me.txtOffset.Text)
@@ -152,8 +159,10 @@ Public Class frmMatrix
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "ImageSDKDemo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
     ' GUI events handle
 
@@ -163,8 +172,11 @@ Public Class frmMatrix
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' The boxes are read here too, so the properties hold the typed values even if Preview was
-        ' never pressed.
-        GetDataInfo()
+        ' never pressed. A refused value keeps the dialog open.
+        If Not GetDataInfo() Then
+            Me.DialogResult = DialogResult.None
+            Return
+        End If
         Me.Close()
     End Sub
 

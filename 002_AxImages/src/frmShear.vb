@@ -101,6 +101,8 @@ Public Class frmShear
 			If Not m_Bounded Is Nothing Then
 				frmMain.ShowErrorInfo(Me.ParentForm, m_Bounded.LastError)
 				Throw
+			Else
+				Common.ErrorBox(Me, ex.Message)
 			End If
 		End Try
 	End Sub

@@ -51,15 +51,18 @@ Public Class AcquireTests
     End Sub
 
     ''' <summary>
-    ''' Filter > Matrix with a zero divisor: the dialog refuses it ("Divisor can't be zero") and
-    ''' closes with OK, FilterMatrix fails, and ShowErrorInfo reports the page's LastError as
-    ''' severity [facility] : error text.
+    ''' Filter > Matrix with a zero divisor: Preview refuses it ("Divisor can't be zero"), the
+    ''' filter runs with the divisor it had (none yet) and fails, and ShowErrorInfo reports the
+    ''' page's LastError as severity [facility] : error text. OK refuses it too and keeps the
+    ''' dialog open, so the page is left as it was.
     ''' </summary>
     <Fact>
     Public Sub FailingComponentCall_ShowsSeverityFacilityAndErrorText()
         WithMain(Sub(main)
             Dim refusal As DialogWatch = Nothing
             Dim report As DialogWatch = Nothing
+            Dim refusedOK As DialogWatch = Nothing
+            Dim openAfterOK As Boolean
             OnDialog(Sub(d)
                          Dim dlg As frmMatrix = DirectCast(d, frmMatrix)
                          dlg.txtDivisor.Text = "0"
@@ -67,14 +70,20 @@ Public Class AcquireTests
                                                 report = OnDialog(Sub(errorBox) PressButton(errorBox, "OK"))
                                                 PressButton(box, "OK")
                                             End Sub)
+                         PressButton(dlg, "Preview")
+                         refusedOK = OnDialog(Sub(box) PressButton(box, "OK"))
                          dlg.btnOK.PerformClick()
+                         openAfterOK = dlg.Visible AndAlso dlg.DialogResult = DialogResult.None
+                         dlg.btnCancel.PerformClick()
                      End Sub)
             main.mnuFilter_Matrix.PerformClick()
             Pump(300)
             Assert.Equal("Divisor can't be zero", refusal.Message)
             Assert.True(report.Seen)
             Assert.Equal("Error [Imaging] : Invalid argument", report.Message)
-            Assert.Equal(&H80010001, SelectedPage(main).LastError)
+            Assert.Equal("Divisor can't be zero", refusedOK.Message)
+            Assert.True(openAfterOK)
+            Assert.False(main.mnuEdit_undo.Enabled)
         End Sub)
     End Sub
 

@@ -53,6 +53,9 @@ Public Class FileMenuTests
             Pump()
             Assert.Equal(60, SelectedPage(main).Width)
             Assert.Equal(10, SelectedPage(main).Height)
+            ' Each page has its own undo history.
+            main.mnuImage_Adj_Invert.PerformClick()
+            Assert.True(main.mnuEdit_undo.Enabled)
         End Sub)
     End Sub
 

@@ -160,20 +160,20 @@ Public Class FilterMenuTests
         End Sub)
     End Sub
 
-    ' The table maps i to i / 4 + 50 for i < 255 and 255 to 0: &HCCFFCC becomes &H650065.
+    ' The table maps i to i / 4 + 50, 255 included: &HCCFFCC becomes &H657165.
     <Fact>
     Public Sub Table_OnTheSelectionElseTheWholePage()
         WithMain(Sub(main)
             SelectedViewer(main).SetSelRect(10, 10, 20, 20)
             main.mnuFilter_Table.PerformClick()
             Dim page As AxImagesLib.AxPage = SelectedPage(main)
-            Assert.Equal({&H650065UI, &H650065UI, &HCCFFCCUI, &HCCFFCCUI},
+            Assert.Equal({&H657165UI, &H657165UI, &HCCFFCCUI, &HCCFFCCUI},
                          {Pixel(page, 10, 10), Pixel(page, 19, 19), Pixel(page, 20, 20), Pixel(page, 9, 9)})
 
             SelectedViewer(main).SetSelRect(0, 0, 0, 0)
             main.mnuFilter_Table.PerformClick()
             page = SelectedPage(main)
-            Assert.Equal({&H650065UI, &H650065UI}, {Pixel(page, 299, 199), Pixel(page, 0, 0)})
+            Assert.Equal({&H657165UI, &H657165UI}, {Pixel(page, 299, 199), Pixel(page, 0, 0)})
         End Sub)
     End Sub
 

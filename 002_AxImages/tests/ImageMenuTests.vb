@@ -36,12 +36,14 @@ Public Class ImageMenuTests
         End Sub)
     End Sub
 
+    ' A whole-page preview before the selection is made leaves nothing outside the selection.
     <Fact>
     Public Sub Brightness_SelectionInThePreview_CancelDropsIt()
         WithMain(Sub(main)
             Dim preview As AxImagesLib.AxPage = Nothing
             OnDialog(Sub(d)
                          Dim dlg As frmBrightness = DirectCast(d, frmBrightness)
+                         Slide(dlg.trackBar1, -100)
                          dlg.axViewer.SetSelRect(10, 10, 20, 20)
                          Slide(dlg.trackBar1, -204)
                          preview = dlg.NewPage
