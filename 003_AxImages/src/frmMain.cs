@@ -1573,6 +1573,7 @@ namespace AxImages
 			{
 				while (state.li.Count-1 != state.pos) 
 				{
+					if (Marshal.IsComObject(state.li[state.li.Count-1])) Marshal.ReleaseComObject(state.li[state.li.Count-1]);
 					state.li.RemoveAt(state.li.Count-1);
 				};
 				ShowRedo(false);
@@ -1827,6 +1828,7 @@ namespace AxImages
 		{
 			frmAbout dlg = new frmAbout();
 			dlg.ShowDialog(this);
+			dlg.Dispose();
 		}
 		private void mnuFile_New_Click(object sender, System.EventArgs e)
 		{
@@ -2155,8 +2157,9 @@ namespace AxImages
 				CreateViewers();
 				EnableMenus(true);
 
-				// create position in temp array
-				InitStateArr(0);
+				// create position in temp array, one for every page of the file
+				for (int i = 0; i < m_Pages.Length; i++)
+					InitStateArr(i);
 
 				if (Marshal.IsComObject(imgMgr)) Marshal.ReleaseComObject(imgMgr);
 			}
@@ -2297,8 +2300,9 @@ namespace AxImages
 				fileHeader.bfReserved1 = 0;
 				fileHeader.bfReserved2 = 0;
 				// Pixel data follows the file header, the info header and one 4-byte RGBQUAD per
-				// palette entry. For example, with 14 + 40 + 256×4, the offset is 1078.
-				fileHeader.bfOffBits = fileHeaderSize + infoHeaderSize + bi.biClrUsed*4;
+				// palette entry (0 used colours at up to 8 bpp means all 2^bits). For example, with
+				// 14 + 40 + 256×4, the offset is 1078.
+				fileHeader.bfOffBits = fileHeaderSize + infoHeaderSize + (bi.biClrUsed == 0 && bi.biBitCount <= 8 ? 1 << bi.biBitCount : bi.biClrUsed)*4;
 				// biSizeImage may be 0 for uncompressed DIBs, in which case bfSize counts only the
 				// headers.
 				fileHeader.bfSize = fileHeader.bfOffBits + bi.biSizeImage;
@@ -2320,7 +2324,10 @@ namespace AxImages
 
 				// remove old page
 				if (IsImgHavePage())
+				{
+					RemoveAllViewers();
 					RemoveAllTabs();
+				}
 				m_Pages.Clear();
 
 				AxImagesLib.AxImage img = new AxImagesLib.AxImageClass();
@@ -2336,17 +2343,17 @@ namespace AxImages
 
 				// create position in temp array
 				InitStateArr(0);
-				// The scanner object is freed only on the success path. If loading throws, the
-				// empty catch skips this step.
-				if ((int)this.Tag == 1)
-					ScanerDemo.Twain_Def.SXC_DeleteTwainObject(userData);
-				else
-					ScanerDemo.Wia_Def.SXC_DeleteWiaObject(userData);
-				this.Tag = 0;
 			} 
-			catch 
+			catch (Exception ex)
 			{
+				Common.ErrorBox(this, ex.Message);
 			}
+			// The scanner object is freed once a non-empty transfer is loaded, or has failed to load.
+			if ((int)this.Tag == 1)
+				ScanerDemo.Twain_Def.SXC_DeleteTwainObject(userData);
+			else
+				ScanerDemo.Wia_Def.SXC_DeleteWiaObject(userData);
+			this.Tag = 0;
 		}
 
 		/// <summary>
@@ -2501,7 +2508,10 @@ namespace AxImages
 
 		private void DoPaste() 
 		{
-			InsertPage(m_CPBuffer.page);
+			if (m_CPBuffer.method == CP_Method.CP_None)
+				Common.ErrorBox(this, "There is no page to paste!");
+			else
+				InsertPage(m_CPBuffer.page);
 		}
 
 		private void DoRemove() 
@@ -2510,8 +2520,7 @@ namespace AxImages
 		}
 
 		/// <summary>
-		/// Relabels tabs by position after a removal. The loop stops at the first page that has its
-		/// own name, so unnamed pages after it keep their old numbers.
+		/// Relabels tabs by position after a removal. Pages with their own name keep it.
 		/// </summary>
 		private void RenameTabs() 
 		{
@@ -2522,7 +2531,7 @@ namespace AxImages
 				if (p.PageName == "")
 					tabControl.TabPages[i].Text = "Page " + (i + 1).ToString();
 				else
-					break;
+					continue;
 			}
 		}
 
@@ -2555,9 +2564,15 @@ namespace AxImages
 				// after, so that it is shown and SelectedIndexChanged sets its Undo and Redo.
 				tabControl.Select();
 				tabControl.SelectedIndex = -1;
+				TabPage tp = tabControl.TabPages[ind];
 				tabControl.TabPages.RemoveAt(ind);
 				tabControl.SelectedIndex = Math.Min(ind, tabControl.TabPages.Count - 1);
 				RenameTabs();
+				// The removed tab's undo snapshots are released, and the tab is disposed with its view.
+				if (tp.Tag != null)
+					foreach (object o in ((State)tp.Tag).li)
+						if (Marshal.IsComObject(o)) Marshal.ReleaseComObject(o);
+				tp.Dispose();
 			} 
 			catch (Exception ex) 
 			{
@@ -3786,9 +3801,8 @@ namespace AxImages
 				byte [] tg = new byte[256];
 				byte [] tb = new byte[256];
 				// Each table entry is i²/4 + 100, truncated to a byte. For example, i = 10 gives
-				// 25 + 100 = 125, and i = 40 gives 400 + 100 = 500, which wraps to 244. Index 255
-				// is left at 0 because the loop stops at 254.
-				for (int i=0; i<255; i++) 
+				// 25 + 100 = 125, and i = 40 gives 400 + 100 = 500, which wraps to 244.
+				for (int i=0; i<256; i++) 
 				{
 					tr[i] = (byte)((i*i >> 2) + 100);
 					tg[i] = (byte)((i*i >> 2) + 100);
@@ -4507,13 +4521,18 @@ namespace AxImages
         }
 
         /// <summary>
-        /// The exception itself is not used. The message comes from the selected page's LastError,
-        /// so an error raised somewhere other than the selected page may show as nothing or as an
-        /// unrelated code.
+        /// The message comes from the selected page's LastError (looked up without SelectedPage, as
+        /// its own failure comes here); without a page or a page error, the exception's own message
+        /// is shown.
         /// </summary>
         private void ShowErrorInfo(System.Exception ex)
         {
-            AxImagesLib.AxPage s = SelectedPage;
+            AxImagesLib.AxPage s = m_Pages[tabControl.SelectedIndex];
+            if (s == null || s.LastError == 0)
+            {
+                Common.ErrorBox(this, ex.Message);
+                return;
+            }
             int err = s.LastError;
             ShowErrorInfo(this, err);
         }

@@ -124,6 +124,9 @@ public class FileEditTests
 		{
 			Menu(main, "mnuEdit").PerformSelect();
 			Assert.False(Menu(main, "mnuEdit_Paste").Enabled);
+			Watch nothing = OnDialog(d => Press(d, "OK"));
+			Tool(main, "tlbbtnPaste");
+			Assert.Equal("There is no page to paste!", nothing.Message);
 			Click(main, "mnuEdit_Copy");
 			Menu(main, "mnuEdit").PerformSelect();
 			Assert.True(Menu(main, "mnuEdit_Paste").Enabled);

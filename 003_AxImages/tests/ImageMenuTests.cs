@@ -19,7 +19,7 @@ public class ImageMenuTests
 			string shown = null;
 			OnDialog(d => { shown = string.Join(" ", new[] { "lblWidth", "lblHeight", "lblFormat" }.Select(n => Find<Label>(d, n).Text)); Press(d, "OK"); });
 			Click(main, "mnuImage_Info");
-			Assert.Equal("300 200 8 bpp rgb", shown);
+			Assert.Equal("300 200 24 bpp rgb", shown);
 			foreach (string space in new[] { "RGB", "HLS", "YUV", "YIQ", "XYZ" })
 			{
 				OnDialog(d => { shown = string.Concat(new[] { "lblR", "lblG", "lblB" }.Select(n => Find<Label>(d, n).Text)); Press(d, "OK"); });
