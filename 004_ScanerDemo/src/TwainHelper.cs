@@ -164,7 +164,7 @@ namespace ScanerDemo
 			//
 			AddLog("Initializing TWAIN library...");
 			int ret = Twain_Def.SXC_InitTwain(m_object);
-			Debuggi.WriteLine("SXC_InitTwain", m_object, false);
+			Debuggi.WriteLine("SXC_InitTwain", ret, false);
 
 			if (!TraceError(ret))
 			{

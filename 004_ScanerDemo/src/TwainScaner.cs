@@ -70,8 +70,11 @@ namespace ScanerDemo
 		{
 			try
 			{
-				// If the constructor throws, nothing is assigned and m_helper keeps its previous
-				// value. OnScan is subscribed only to a helper that was fully created.
+				// A helper from an earlier Init is disposed first, which deletes its native object.
+				// If the constructor throws, m_helper keeps that disposed helper. OnScan is
+				// subscribed only to a helper that was fully created.
+				if (m_helper != null)
+					m_helper.Dispose();
 				m_helper = new TwainHelper(true, m_parent, m_log);
 				m_helper.ScanerMsg += new
 					ScanerCallbackManager.ScanerCallbackEventHandler(OnScan);

@@ -152,6 +152,9 @@ namespace ScanerDemo
 			}
 			base.Dispose( disposing );
 
+			// The bitmap wraps m_BitmapData, so it goes first.
+			if (m_Bitmap != null)
+				m_Bitmap.Dispose();
 			// Runs after base.Dispose and whether or not disposing is true, so the unmanaged copy
 			// is released on every dispose path; cleared once freed, as Dispose may run more than once.
 			if (m_BitmapData != IntPtr.Zero)

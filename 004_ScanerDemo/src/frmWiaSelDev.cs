@@ -274,12 +274,14 @@ namespace ScanerDemo
 
 		/// <summary>
 		/// Passes the ID of the entry chosen in the combo box; this relies on combo items and
-		/// m_pInfo sharing the same order.
+		/// m_pInfo sharing the same order. When the listing failed nothing is chosen, and the
+		/// dialog only closes.
 		/// </summary>
 		private void btnSel_Click(object sender, System.EventArgs e)
 		{
 			// Select device by ID
-			m_helper.SelectDeviceByID(m_pInfo[cmbDevID.SelectedIndex].DeviceID);
+			if (m_pInfo != null && cmbDevID.SelectedIndex >= 0)
+				m_helper.SelectDeviceByID(m_pInfo[cmbDevID.SelectedIndex].DeviceID);
 			
 			// Close dialog
 			this.Close();		

@@ -131,14 +131,14 @@ namespace ScanerDemo
         public static extern int SXC_WIAGetDeviceInfo2(int wiaObject, ref WIA_Device_Information2 pInfo);
 
         /// <summary>
-        /// Count is the number of entries the caller expects. WiaHelper passes a reference to the
-        /// first element of an array of that length.
+        /// Count is the number of entries the caller expects. WiaHelper passes an array of that
+        /// length, marshalled whole both ways.
         /// </summary>
         [DllImport("xcscan30", EntryPoint = "SXC_WIAGetAllDevices")]
-        public static extern int SXC_WIAGetAllDevices(int wiaObject, ref WIA_Device_Information pInfo, int Count);
+        public static extern int SXC_WIAGetAllDevices(int wiaObject, [In, Out] WIA_Device_Information[] pInfo, int Count);
 
         [DllImport("xcscan30", EntryPoint = "SXC_WIAGetAllDevices2")]
-        public static extern int SXC_WIAGetAllDevices2(int wiaObject, ref WIA_Device_Information2 pInfo, int Count);
+        public static extern int SXC_WIAGetAllDevices2(int wiaObject, [In, Out] WIA_Device_Information2[] pInfo, int Count);
 
         [DllImport("xcscan30", EntryPoint = "SXC_WIASetColorMode")]
         public static extern int SXC_WIASetColorMode(int wiaObject, int mode);

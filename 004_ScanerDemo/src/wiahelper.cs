@@ -137,7 +137,7 @@ namespace ScanerDemo
 
             AddLog("Initializing WIA library...");
             int res = Wia_Def.SXC_CreateWIAManager(m_object);
-            Debuggi.WriteLine("SXC_CreateWiaManager", m_object);
+            Debuggi.WriteLine("SXC_CreateWiaManager", res);
             if (!TraceError(res))
             {
                 DeleteWiaObject();
@@ -222,8 +222,8 @@ namespace ScanerDemo
         }
 
         /// <summary>
-        /// DevNum must be at least 1. With 0, taking InfoArray[0] throws IndexOutOfRangeException
-        /// before the native call.
+        /// DevNum must be at least 1. With 0, the native call refuses the empty array and
+        /// CommonException is thrown.
         /// </summary>
         public void GetAllDevices(int DevNum, out Wia_Def.WIA_Device_Information[] pInfo)
         {
@@ -234,7 +234,7 @@ namespace ScanerDemo
             AddLog("Getting all devices...");
             Wia_Def.WIA_Device_Information[] InfoArray = new Wia_Def.WIA_Device_Information[DevNum];
             int res;
-            res = Wia_Def.SXC_WIAGetAllDevices(m_object, ref InfoArray[0], DevNum);
+            res = Wia_Def.SXC_WIAGetAllDevices(m_object, InfoArray, DevNum);
             Debuggi.WriteLine("SXC_GetSourcesInfo", res);
             pInfo = InfoArray;
             if (!TraceError(res))

@@ -68,6 +68,9 @@ namespace ScanerDemo
         /// </summary>
         public void Init()
         {
+            // A helper from an earlier Init is disposed first, which deletes its native object.
+            if (m_helper != null)
+                m_helper.Dispose();
             m_helper = new WiaHelper(true, m_parent, m_log);
             m_helper.ScanerMsg += new ScanerCallbackManager.ScanerCallbackEventHandler(OnScan);
         }
