@@ -265,6 +265,14 @@ Public Class frmChild
 
             'construct Bitmap
             m_Bitmap = New Bitmap(width, height, stride, format, scan0)
+            ' An indexed DIB's colour table (grey levels, for instance) replaces the default palette.
+            If bmih.biBitCount <= 8 Then
+                Dim pal As ColorPalette = m_Bitmap.Palette
+                For i As Integer = 0 To Math.Min(PalSize \ 4, pal.Entries.Length) - 1
+                    pal.Entries(i) = Color.FromArgb(255, Color.FromArgb(Marshal.ReadInt32(pPal, i * 4)))
+                Next
+                m_Bitmap.Palette = pal
+            End If
 
         Catch ex As Exception
             ErrorBox(Me, ex.Message)
@@ -361,7 +369,8 @@ Public Class frmChild
         'getting the memory type..
 
         memType = 0
-        ' Formats not listed keep memType at 0.
+        ' Formats not listed keep memType at 0. VB runs only the first matching Case, so each
+        ' Case sets its own memType.
         Select Case format
             Case PixelFormat.Format1bppIndexed
                 memType = MemoryType_1bpp
@@ -370,16 +379,19 @@ Public Class frmChild
             Case PixelFormat.Format8bppIndexed
                 memType = MemoryType_8bpp
             Case PixelFormat.Format16bppArgb1555, PixelFormat.Format16bppGrayScale, PixelFormat.Format16bppRgb555
+                memType = MemoryType_16bpp
             Case PixelFormat.Format16bppRgb565
                 memType = MemoryType_16bpp
             Case PixelFormat.Format24bppRgb
                 memType = MemoryType_24bpp
             Case PixelFormat.Format32bppArgb, PixelFormat.Format32bppPArgb
+                memType = MemoryType_32bpp
             Case PixelFormat.Format32bppRgb
                 memType = MemoryType_32bpp
         End Select
 
-        action = IMG_PageCreateFromMemory(width, height, memType, scan0, stride, m_DataSize, PalSize, pPal, page)
+        ' PalSize is in bytes; the library takes the number of 4-byte entries.
+        action = IMG_PageCreateFromMemory(width, height, memType, scan0, stride, m_DataSize, PalSize \ 4, pPal, page)
         If IS_IMG_FAILED(action) Then
             ErrorBox(Me, "Can't create page!")
             Return False

@@ -56,6 +56,7 @@ Public Class frmMain
     Private Sub DoShowAbout()
         Dim about As New frmAbout()
         about.ShowDialog(Me)
+        about.Dispose()
     End Sub
     Private Sub mnuHelp_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp_About.Click
         DoShowAbout()
