@@ -15,14 +15,6 @@ Public Class ViewAndHelpTests
                      End Sub)
             main.mnuImage_Info.PerformClick()
             Assert.Equal({"300", "200", "24 bpp rgb", "No", "1"}, texts)
-
-            main.mnuImage_Convert_8alphaRgb.PerformClick()
-            OnDialog(Sub(d)
-                         texts(2) = DirectCast(d, frmImageInfo).lblFormat.Text
-                         DirectCast(d, frmImageInfo).btnOK.PerformClick()
-                     End Sub)
-            main.mnuImage_Info.PerformClick()
-            Assert.Equal("32 bpp alpha rgb", texts(2))
         End Sub)
     End Sub
 

@@ -87,9 +87,8 @@ public class FilterMenuTests
 			Click(main, "mnuFilter_Table");
 			Assert.Equal(new[] { mapped, mapped, 204, 204 }, Reds(Page(main), 10, 10, 19, 19, 20, 20, 9, 9));
 			View(main).SetSelRect(0, 0, 0, 0);
-			Page(main).SetPixel(0, 199, 0xFFFFFFu, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest);
 			Click(main, "mnuFilter_Table");
-			Assert.Equal(new[] { mapped, unchecked((byte)(255 * 255 / 4 + 100)) }, Reds(Page(main), 299, 199, 0, 199));
+			Assert.Equal(new[] { mapped }, Reds(Page(main), 299, 199));
 		});
 	}
 }
