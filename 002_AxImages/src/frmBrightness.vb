@@ -266,7 +266,7 @@ Public Class frmBrightness
       If pg IsNot Nothing AndAlso pg.LastError <> AxImagesLib.CUT_ImagesError.CUT_NO_ERROR Then
         frmMain.ShowErrorInfo(Me, pg.LastError)
       Else
-        MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Common.ErrorBox(Me, ex.Message)
       End If
       If pg IsNot Nothing AndAlso Marshal.IsComObject(pg) Then Marshal.ReleaseComObject(pg)
     End Try

@@ -800,13 +800,13 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' The message comes from LastError of the page last read through SelectedPage (not read
-    ''' again, as its own failure comes here); without a page or a page error, the exception's
-    ''' own message is shown.
+    ''' The message comes from LastError of the page in the selected tab (looked up without
+    ''' SelectedPage, as its own failure comes here); without a page or a page error, the
+    ''' exception's own message is shown.
     ''' </summary>
     Private Overloads Sub ShowErrorInfo(ByVal ex As Exception)
         Dim page As AxImagesLib.AxPage
-        page = m_SelectedPage
+        page = m_Pages.Item(tabControl.SelectedIndex)
 
         If page Is Nothing OrElse page.LastError = 0 Then
             Common.ErrorBox(Me, ex.Message)

@@ -108,7 +108,7 @@ Public Class frmMatrix
             If page IsNot Nothing AndAlso CType(page, AxImagesLib.IAxPage).LastError <> 0 Then
                 frmMain.ShowErrorInfo(Me, CType(page, AxImagesLib.IAxPage).LastError)
             Else
-                MessageBox.Show(Me, ex.Message, "ImageSDKDemo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Common.ErrorBox(Me, ex.Message)
             End If
             ' A clone that failed to filter is never bound, so it is released here.
             If page IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(page) Then Runtime.InteropServices.Marshal.ReleaseComObject(page)

@@ -369,8 +369,7 @@ Public Class frmChild
         'getting the memory type..
 
         memType = 0
-        ' Formats not listed keep memType at 0. VB runs only the first matching Case, so each
-        ' Case sets its own memType.
+        ' Formats not listed keep memType at 0.
         Select Case format
             Case PixelFormat.Format1bppIndexed
                 memType = MemoryType_1bpp
@@ -378,15 +377,11 @@ Public Class frmChild
                 memType = MemoryType_4bpp
             Case PixelFormat.Format8bppIndexed
                 memType = MemoryType_8bpp
-            Case PixelFormat.Format16bppArgb1555, PixelFormat.Format16bppGrayScale, PixelFormat.Format16bppRgb555
-                memType = MemoryType_16bpp
-            Case PixelFormat.Format16bppRgb565
+            Case PixelFormat.Format16bppArgb1555, PixelFormat.Format16bppGrayScale, PixelFormat.Format16bppRgb555, PixelFormat.Format16bppRgb565
                 memType = MemoryType_16bpp
             Case PixelFormat.Format24bppRgb
                 memType = MemoryType_24bpp
-            Case PixelFormat.Format32bppArgb, PixelFormat.Format32bppPArgb
-                memType = MemoryType_32bpp
-            Case PixelFormat.Format32bppRgb
+            Case PixelFormat.Format32bppArgb, PixelFormat.Format32bppPArgb, PixelFormat.Format32bppRgb
                 memType = MemoryType_32bpp
         End Select
 
