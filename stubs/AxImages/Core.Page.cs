@@ -350,7 +350,17 @@ namespace AxImagesLib
                 bitmap.Save(bmp, System.Drawing.Imaging.ImageFormat.Bmp);
             if (Xclip("-i -t image/bmp", bmp.ToArray()) == null)
                 throw Fail(AxErrors.FacilityClipboard, AxErrors.WriteFailed);
+            // The xclip started here ends at once; the process it leaves behind takes the selection a
+            // moment later, so the copy is done when the clipboard offers the image (3 s at most).
+            for (int waited = 0; waited < 3000 && !OffersBmp(); waited += 20)
+                System.Threading.Thread.Sleep(20);
             Ok();
+        }
+
+        private static bool OffersBmp()
+        {
+            byte[] targets = Xclip("-o -t TARGETS", null);
+            return targets != null && System.Text.Encoding.ASCII.GetString(targets).Contains("image/bmp");
         }
 
         /// <summary>A page from the image/bmp or image/png that the CLIPBOARD selection's owner offers; null if there is none.</summary>
