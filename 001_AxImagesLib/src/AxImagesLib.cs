@@ -75,7 +75,7 @@ namespace AxImagesLib {
             // IID_IAxImageEvents
             //
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tempConnectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            this.m_ConnectionPoint = tempConnectionPoint;
             // Init is only called from add_InProgress under the lock, so the connection point and
             // a new empty list are always set together.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -136,7 +136,7 @@ namespace AxImagesLib {
                         // Delegate.Equals compares target and method, so a newly built delegate
                         // for the same method and target matches the stored one.
                         if ((((eventSinkHelper.m_InProgressDelegate != null) 
-                                    && ((bool)(eventSinkHelper.m_InProgressDelegate.Equals(handler))))) == true) {
+                                    && eventSinkHelper.m_InProgressDelegate.Equals(handler))) == true) {
                             this.m_aEventSinkHelpers.RemoveAt(index);
                             // 
                             // derigister eventSinkHelper as a listener on ConnectionPoint.
@@ -269,7 +269,7 @@ namespace AxImagesLib {
             // IID_IAxPageEvents
             //
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tempConnectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            this.m_ConnectionPoint = tempConnectionPoint;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -323,7 +323,7 @@ namespace AxImagesLib {
                         // Delegate.Equals matches on target and method, so an equal but separately
                         // created delegate removes the stored sink.
                         if ((((eventSinkHelper.m_Fire_InProgressDelegate != null) 
-                                    && ((bool)(eventSinkHelper.m_Fire_InProgressDelegate.Equals(handler))))) == true) {
+                                    && eventSinkHelper.m_Fire_InProgressDelegate.Equals(handler))) == true) {
                             this.m_aEventSinkHelpers.RemoveAt(index);
                             // 
                             // derigister eventSinkHelper as a listener on ConnectionPoint.
@@ -427,7 +427,7 @@ namespace AxImagesLib {
             // IID_IAxImageManagerEvents
             //
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tempConnectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            this.m_ConnectionPoint = tempConnectionPoint;
             // The connection point and a new empty list are set together.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
