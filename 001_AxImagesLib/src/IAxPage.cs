@@ -6,7 +6,7 @@ namespace AxImagesLib {
     /// </summary>
     [Guid("9374C614-AD58-4726-905F-430D638FC7BD")]
     [System.Runtime.InteropServices.ComImport()]
-    [TypeLibType(4288)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDual)]
     public interface IAxPage
     {
         #region Methods
@@ -17,7 +17,7 @@ namespace AxImagesLib {
         /// </summary>
         /// <param name="pAxImage">Активный объект rdImage.</param>
         /// <param name="PageIndex">Индекс страницы в активном документе.</param>
-        [DispId(1), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(64)]
+        [DispId(1), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void Internal_Init([In][MarshalAs(UnmanagedType.Interface)] AxImage pAxImage, [In] int PageIndex);
         /// <summary>
         /// Метод отображение страницы на графическом носителе переданном в функцию.
@@ -60,7 +60,7 @@ namespace AxImagesLib {
         /// Методу передаётся контекст отображения (AxView объект).
         /// </summary>
         /// <param name="pView">Контекст отображения.</param>
-        [DispId(7), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(64)]
+        [DispId(7), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void SetView([In][MarshalAs(UnmanagedType.Interface)] AxView pView);
         /// <summary>
         /// Метод изменяет размер страницы, путём его скалирования или увеличения.
@@ -146,7 +146,7 @@ namespace AxImagesLib {
         /// Internal method used for cross-dll interaction.
         /// </summary>
         /// <param name="pXCPage"> </param>
-        [DispId(25), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(64)]
+        [DispId(25), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void _InitByXCPage([In] uint pXCPage);
         /// <summary>
         /// Метод SplitHLS разбивает изображение на отдельные каналы -  Hue(оттенок), Lightness(высветленность), and Saturation(насыщенность ).
@@ -280,7 +280,7 @@ namespace AxImagesLib {
         /// Internal method used for cross-dll interaction.
         /// </summary>
         /// <param name="pXCPage">Хэндл внутренней страницы.</param>
-        [DispId(41), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(64)]
+        [DispId(41), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void _InternalGetXCPage(out uint pXCPage);
         /// <summary>
         /// Метод выполняет медианную фильтрацию страницы.
@@ -434,7 +434,7 @@ namespace AxImagesLib {
         /// <summary>
         /// Internal method used for cross-dll interaction.
         /// </summary>
-        [DispId(61), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(64)]
+        [DispId(61), MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void _Internal_ViewIsDestroying();
         /// <summary>
         /// Метод выполняет копирование или вырезание части страницы в буфер обмена.

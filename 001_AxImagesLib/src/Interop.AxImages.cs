@@ -40,9 +40,9 @@ namespace AxImagesLib
     /// Source interface _IAxPageEvents from the type library
     /// </summary>
     [ComImport]
-    [TypeLibType(((short)(4096)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [Guid("5977120F-47B5-4221-A5A4-27C3420459BC")]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _IAxPageEvents {
         /// <summary>
         /// Events arrive through IDispatch::Invoke, so only this DispId links the native
@@ -64,7 +64,7 @@ namespace AxImagesLib
     /// Interface IAxSaveDialog 
     /// </summary>
     [ComImport]
-    [TypeLibType(((short)(4288)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDual)]
     [Guid("C30719BC-6D45-405E-9D3D-193ECD5FA1B9")]
     public interface IAxSaveDialog {
         
@@ -92,7 +92,7 @@ namespace AxImagesLib
     /// Interface IAxView 
     /// </summary>
     [ComImport]
-    [TypeLibType(((short)(4160)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     [Guid("EC98C942-3A22-4339-9D21-FB00E0140431")]
     public interface IAxView {
         
@@ -249,12 +249,12 @@ namespace AxImagesLib
         uint BackColor {
             [DispId(-501)]
             [MethodImpl(MethodImplOptions.InternalCall)]
-            [TypeLibFunc(((short)(12)))]
+            [TypeLibFunc(TypeLibFuncFlags.FBindable | TypeLibFuncFlags.FRequestEdit)]
             [return: ComAliasName("stdole.OLE_COLOR")]
             get;
             [DispId(-501)]
             [MethodImpl(MethodImplOptions.InternalCall)]
-            [TypeLibFunc(((short)(12)))]
+            [TypeLibFunc(TypeLibFuncFlags.FBindable | TypeLibFuncFlags.FRequestEdit)]
             [param: In()]
             [param: ComAliasName("stdole.OLE_COLOR")]
             set;
@@ -265,7 +265,7 @@ namespace AxImagesLib
     /// Interface IAxView2 
     /// </summary>
     [ComImport]
-    [TypeLibType(((short)(4160)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     [Guid("AC27F597-3163-4F2E-A76E-0E4A3DEF1A8F")]
     public interface IAxView2 : IAxView {
         
@@ -317,9 +317,9 @@ namespace AxImagesLib
     /// Source interface _IAxImageEvents from the type library
     /// </summary>
     [ComImport]
-    [TypeLibType(((short)(4096)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [Guid("75F27E2E-8E8A-4611-8CDE-4A0E4A1BFCB5")]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _IAxImageEvents {
         /// <summary>
         /// Dispatch-only source interface: the DispId, not the method name or position, selects the
@@ -342,7 +342,7 @@ namespace AxImagesLib
     /// </summary>
     [ComImport]
     [Guid("0C733A30-2A1C-11CE-ADE5-00AA0044773D")]
-    [InterfaceType(((short)(1)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface ISequentialStream {
         /// <summary>
         /// pv is declared as a single byte by reference. cb tells the stream how many bytes to read
@@ -359,7 +359,7 @@ namespace AxImagesLib
     /// </summary>
     [ComImport]
     [Guid("0000000C-0000-0000-C000-000000000046")]
-    [InterfaceType(((short)(1)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IStream : ISequentialStream {
         /// <summary>
         /// This interface derives from IUnknown only, so calls go through the vtable. Every method
