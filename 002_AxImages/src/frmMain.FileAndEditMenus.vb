@@ -44,15 +44,15 @@ Partial Public Class frmMain
 	
 	Private Sub CurrentImage_InProgress(ByVal State As Integer, ByVal Level As Integer) Handles m_EmptyImage.InProgress, m_SelectedPage.Fire_InProgress
 		Select Case State
-			Case 1 'AXC_OPS_ENTER
+			Case AXI_CallbackStage_Start
 				EnterWaitState()
 				m_ImgProgressVal = Level
-			Case 2 'AXC_OPS_PROGRESS
+			Case AXI_CallbackStage_Processing
 				' ENTER stores Level as the total. Progress is redrawn only when Level is a
 				' multiple of MaxStateSize, as a percentage of that total; for example, 50 of 200
 				' gives 25.
 				If (Level Mod MaxStateSize) = 0 Then EnterWaitState2(Level * 100 \ m_ImgProgressVal)
-			Case 3 'AXC_OPS_LEAVE
+			Case AXI_CallbackStage_Finish
 				LeaveWaitState()
 		End Select
 	End Sub
@@ -574,7 +574,7 @@ Partial Public Class frmMain
 	Private Sub mnuEdit_Select(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEdit.Select
 		mnuEdit_Paste.Enabled = Not (m_CPBuffer.method = CP_Method.CP_None)
 		' Clipboard format 8 is CF_DIB, the format that PageFromClipboard is asked to read.
-		mnuEdit_FromClip.Enabled = IsClipboardFormatAvailable(8)
+		mnuEdit_FromClip.Enabled = IsClipboardFormatAvailable(CF_DIB)
 		mnuEdit_Remove.Enabled = m_Pages.Length > 0
 		mnuEdit_Copy.Enabled = m_Pages.Length > 0
 		mnuEdit_Cut.Enabled = mnuEdit_Copy.Enabled
@@ -750,7 +750,7 @@ Partial Public Class frmMain
 	
 	Private Sub mnuEdit_FromClip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEdit_FromClip.Click
 		Try
-			If Not IsClipboardFormatAvailable(8) Then
+			If Not IsClipboardFormatAvailable(CF_DIB) Then
 				Common.ErrorBox(Me, "The clipboard is empty!")
 				Exit Sub
 			End If

@@ -155,10 +155,10 @@ Partial Public Class frmMain
             SetRect(r, 0, 0, w, h)
             SetTextColor(hdc, REDFF_CLR)
             ' Mode 1 is TRANSPARENT, so the page shows through behind the letters.
-            SetBkMode(hdc, 1)
+            SetBkMode(hdc, TRANSPARENT)
             ' &H1 + &H20 is DT_CENTER with DT_SINGLELINE, so the text is centred on one line
             ' across the whole page rectangle.
-            DrawText(hdc, sText, sText.Length, r, &H1 + &H20)
+            DrawText(hdc, sText, sText.Length, r, DT_CENTER Or DT_SINGLELINE)
 
             ' The old font must be selected back before the created one is deleted, because GDI
             ' will not delete an object still selected into a DC. The stock font is never deleted,
@@ -194,8 +194,8 @@ Partial Public Class frmMain
             EnterWaitState()
             ' The palette edits below need a page whose Format is 1 through 4. Any other format is
             ' converted to format 2 first.
-            If page.Format < 1 Or page.Format > 4 Then
-                page.ConvertToFormat(2)
+            If page.Format < AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed Or page.Format > AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray Then
+                page.ConvertToFormat(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed)
             End If
 
             p_size = page.PaletteSize
@@ -232,8 +232,8 @@ Partial Public Class frmMain
             page = SelectedPage
 
             EnterWaitState()
-            If page.Format < 1 Or page.Format > 4 Then
-                page.ConvertToFormat(2)
+            If page.Format < AxImagesLib.AXC_PageFormat.AXI_PageFormat_1Indexed Or page.Format > AxImagesLib.AXC_PageFormat.AXI_PageFormat_8AlphaGray Then
+                page.ConvertToFormat(AxImagesLib.AXC_PageFormat.AXI_PageFormat_8Indexed)
             End If
 
             ' The palette is read as one array, reversed locally, and written back with one
@@ -285,7 +285,7 @@ Partial Public Class frmMain
 
         ' Clipboard format 8 is CF_DIB. It is checked before the page is touched, so an empty
         ' clipboard only shows a message.
-        If Not IsClipboardFormatAvailable(8) Then
+        If Not IsClipboardFormatAvailable(CF_DIB) Then
             Common.ErrorBox(Me, "The clipboard is empty!")
             Return
         End If
@@ -315,9 +315,9 @@ Partial Public Class frmMain
             ' swallowed and the call is repeated with 2. A failure of the second call reaches the
             ' outer handler.
             Try
-                page.Place(src_page, left, top, width, height, 0, 0, 3)
+                page.Place(src_page, left, top, width, height, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
             Catch
-                page.Place(src_page, left, top, width, height, 0, 0, 2)
+                page.Place(src_page, left, top, width, height, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
             End Try
 
             SelectedViewer.Redraw()
@@ -337,7 +337,7 @@ Partial Public Class frmMain
             Return
         End If
 
-        If Not IsClipboardFormatAvailable(8) Then
+        If Not IsClipboardFormatAvailable(CF_DIB) Then
             Common.ErrorBox(Me, "The clipboard is empty!")
             Return
         End If
@@ -370,9 +370,9 @@ Partial Public Class frmMain
             page_height = height - top
 
             Try
-                page.Tile(src_page, left, top, width, height, 0, 0, page_width, page_height, 0, 0, 3)
+                page.Tile(src_page, left, top, width, height, 0, 0, page_width, page_height, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
             Catch
-                page.Tile(src_page, left, top, width, height, 0, 0, page_width, page_height, 0, 0, 2)
+                page.Tile(src_page, left, top, width, height, 0, 0, page_width, page_height, 0, 0, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
             End Try
 
             SelectedViewer.Redraw()
@@ -394,7 +394,7 @@ Partial Public Class frmMain
             Return
         End If
 
-        If Not IsClipboardFormatAvailable(8) Then
+        If Not IsClipboardFormatAvailable(CF_DIB) Then
             Common.ErrorBox(Me, "The clipboard is empty!")
             Return
         End If
@@ -421,9 +421,9 @@ Partial Public Class frmMain
             End If
 
             Try
-                page.Blend(src_page, left, top, width, height, 0, 0, bm, 3)
+                page.Blend(src_page, left, top, width, height, 0, 0, bm, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
             Catch
-                page.Blend(src_page, left, top, width, height, 0, 0, bm, 2)
+                page.Blend(src_page, left, top, width, height, 0, 0, bm, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
             End Try
 
             SelectedViewer.Redraw()
@@ -520,9 +520,9 @@ Partial Public Class frmMain
             End If
 
             Try
-                page.Fill(0, left, top, width, height, 3)
+                page.Fill(0, left, top, width, height, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
             Catch
-                page.Fill(0, left, top, width, height, 2)
+                page.Fill(0, left, top, width, height, AxImagesLib.AXC_ColorFlags.AXI_Color_Nearest)
             End Try
 
             SelectedViewer.Redraw()
@@ -561,7 +561,7 @@ Partial Public Class frmMain
                 height = page.Height
             End If
 
-            page.FillChannel(2, &HA, left, top, width, height)
+            page.FillChannel(AxImagesLib.AXC_Channel.AXI_Channel_R, &HA, left, top, width, height)
 
             SelectedViewer.Redraw()
 
@@ -599,7 +599,7 @@ Partial Public Class frmMain
                 height = page.Height
             End If
 
-            page.InvertChannel(2, left, top, width, height)
+            page.InvertChannel(AxImagesLib.AXC_Channel.AXI_Channel_R, left, top, width, height)
 
             SelectedViewer.Redraw()
 
@@ -618,7 +618,7 @@ Partial Public Class frmMain
             Return
         End If
 
-        If Not IsClipboardFormatAvailable(8) Then
+        If Not IsClipboardFormatAvailable(CF_DIB) Then
             Common.ErrorBox(Me, "The clipboard is empty!")
             Return
         End If
@@ -878,7 +878,7 @@ Partial Public Class frmMain
         m_FreeRotateData.bAntialias = True
 
         ' The form opens with one 300 by 200 image, so the test menu has a page at once.
-        CreateNewImage(300, 200, 5, &HCCFFCC)
+        CreateNewImage(300, 200, AxImagesLib.AXC_PageFormat.AXI_PageFormat_8RGB, &HCCFFCC)
 
         ' The cut/paste buffer starts with no method and no page.
         m_CPBuffer.method = CP_Method.CP_None
