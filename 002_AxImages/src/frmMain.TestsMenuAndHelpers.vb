@@ -120,7 +120,7 @@ Partial Public Class frmMain
         End If
 
         ' COLORREF is laid out as 0x00BBGGRR, so every channel here is &H64 (100).
-        Const REDFF_CLR As Integer = &H646464
+        Const TEXT_COLOR As Integer = &H646464
         Dim sText As String = "DC DRAWING TEST"
         Dim page As AxImagesLib.AxPage = Nothing
         Try
@@ -153,7 +153,7 @@ Partial Public Class frmMain
             hFontOld = SelectObject(hdc, hFont)
 
             SetRect(r, 0, 0, w, h)
-            SetTextColor(hdc, REDFF_CLR)
+            SetTextColor(hdc, TEXT_COLOR)
             ' Mode 1 is TRANSPARENT, so the page shows through behind the letters.
             SetBkMode(hdc, TRANSPARENT)
             ' &H1 + &H20 is DT_CENTER with DT_SINGLELINE, so the text is centred on one line
