@@ -509,8 +509,7 @@ Partial Public Class frmMain
 	End Sub
 	
 	Private Sub SaveState()
-		Dim index As Integer = tabControl.SelectedIndex
-		SaveState(index)
+		SaveState(tabControl.SelectedIndex)
 	End Sub
 	
 	Private Sub ShowState()

@@ -716,8 +716,7 @@ Partial Public Class frmMain
         Get
             Dim view As AxAxImagesLib.AxAxView
             Try
-                Dim idx As Integer = tabControl.SelectedIndex
-                view = GetViewer(idx)
+                view = GetViewer(tabControl.SelectedIndex)
             Catch ex As Exception
                 ShowErrorInfo(ex)
                 view = Nothing
@@ -731,10 +730,9 @@ Partial Public Class frmMain
         Get
             Dim page As AxImagesLib.AxPage
             Try
-                Dim idx As Integer = tabControl.SelectedIndex
                 ' Pages are looked up by tab index, so m_Pages must stay in the same order as the
                 ' tab pages.
-                page = m_Pages.Item(idx)
+                page = m_Pages.Item(tabControl.SelectedIndex)
                 ' Every read of this property also refreshes m_SelectedPage, or clears it on
                 ' failure.
                 m_SelectedPage = page
@@ -891,7 +889,6 @@ Partial Public Class frmMain
     Private Sub tlbMain_ButtonClick(ByVal sender As System.Object, _
             ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) _
             Handles tlbMain.ButtonClick
-        Dim y As Integer
 
         ' Toolbar buttons are matched by position; indexes 3, 6 and 11 have no action.
         Select Case tlbMain.Buttons.IndexOf(e.Button)
