@@ -188,7 +188,7 @@ Public Class frmChild
         PalSize = PalSize * 4
 
         '.. so palette immediately goes after bitmap info..
-        pPal = CType(CType(pData.ToInt64() + Marshal.SizeOf(bmih), Long), IntPtr)
+        pPal = CType(pData.ToInt64() + Marshal.SizeOf(bmih), IntPtr)
         'and this is stride of the bitmap.. it is 4-byte aligned
         stride = (width * bmih.biBitCount + 31) \ 32 * 4
         'and bitmap data, in .NET, also comes right after palette and
@@ -196,15 +196,15 @@ Public Class frmChild
         If height > 0 Then
             '.. remember, bottom-up DIBs in Windows are stored upside-down.
             'we will create .NET bitmap as bottom-up DIB to avoid this
-            scan0 = CType(CType(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize + _
-                                    stride * (height - 1), Long), IntPtr)
+            scan0 = CType(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize + _
+                                    stride * (height - 1), IntPtr)
             ' Example: width 100 at 24 bpp gives (2400 + 31) \ 32 * 4 = 300 bytes per row. A
             ' negative stride makes Bitmap step upward from scan0, the last stored row, so a
             ' bottom-up DIB shows right side up.
             stride = -stride
         Else
             'and t-d DIBs are stores non-inverse..
-            scan0 = CType(CType(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize, Long), IntPtr)
+            scan0 = CType(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize, IntPtr)
             ' A top-down DIB has a negative biHeight. Bitmap needs a positive height, so the sign
             ' is dropped only after it chose the row order.
             height = -height
