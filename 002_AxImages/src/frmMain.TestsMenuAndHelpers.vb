@@ -154,9 +154,9 @@ Partial Public Class frmMain
 
             SetRect(r, 0, 0, w, h)
             SetTextColor(hdc, TEXT_COLOR)
-            ' Mode 1 is TRANSPARENT, so the page shows through behind the letters.
+            ' TRANSPARENT mode lets the page show through behind the letters.
             SetBkMode(hdc, TRANSPARENT)
-            ' &H1 + &H20 is DT_CENTER with DT_SINGLELINE, so the text is centred on one line
+            ' DT_CENTER with DT_SINGLELINE centres the text on one line
             ' across the whole page rectangle.
             DrawText(hdc, sText, sText.Length, r, DT_CENTER Or DT_SINGLELINE)
 
