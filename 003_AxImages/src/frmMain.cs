@@ -2179,15 +2179,15 @@ namespace AxImages
 			try 
 			{
 				// create twain object
-				int wiaObj = ScanerDemo.Twain_Def.SXC_CreateTwainObject ("Unlock key", "Unlock DevCode");
-				if (wiaObj == 0) 
+				int twainObj = ScanerDemo.Twain_Def.SXC_CreateTwainObject ("Unlock key", "Unlock DevCode");
+				if (twainObj == 0) 
 				{
 					Common.ErrorBox(this, "Can't create Twain Object!");
 					return;
 				}
 
 				// Initialize Twain library
-				int result = ScanerDemo.Twain_Def.SXC_InitTwain(wiaObj);
+				int result = ScanerDemo.Twain_Def.SXC_InitTwain(twainObj);
 				if (result != 0) 
 				{
 					Common.ErrorBox(this, "Can't Initialize Twain library!");
@@ -2199,10 +2199,10 @@ namespace AxImages
 				this.Tag = 1;
 
 				// Set callback function
-				ScanerDemo.Twain_Def.SXC_SetProc(wiaObj, m_ScanerCallback = new ScanerDemo.Twain_Def.Get_Data_Func (ScanerCallbackFunc), wiaObj);
+				ScanerDemo.Twain_Def.SXC_SetProc(twainObj, m_ScanerCallback = new ScanerDemo.Twain_Def.Get_Data_Func (ScanerCallbackFunc), twainObj);
 
 				// Call the dialog to select twain source
-				result = ScanerDemo.Twain_Def.SXC_SelectSourceGUI (wiaObj);
+				result = ScanerDemo.Twain_Def.SXC_SelectSourceGUI (twainObj);
 				if (result != 0) 
 				{
 					Common.ErrorBox(this, "Can't Select Data Source!");
@@ -2210,7 +2210,7 @@ namespace AxImages
 				}
 
 				// Open source
-				result = ScanerDemo.Twain_Def.SXC_OpenSource (wiaObj);
+				result = ScanerDemo.Twain_Def.SXC_OpenSource (twainObj);
 				if (result != 0) 
 				{
 					Common.ErrorBox(this, "Can't Open Data Source!");
@@ -2218,7 +2218,7 @@ namespace AxImages
 				}
 
 				// Enable Source
-				result = ScanerDemo.Twain_Def.SXC_EnableSource (wiaObj, System.IntPtr.Zero, true);
+				result = ScanerDemo.Twain_Def.SXC_EnableSource (twainObj, System.IntPtr.Zero, true);
 				if (result != 0) 
 				{
 					Common.ErrorBox(this, "Can't Enable Source!");
