@@ -3690,9 +3690,8 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					bool ProcessAlpha = dlg.IsProcessAlphaChannel;
 					// 4 selects alpha-channel processing. 0 leaves alpha untouched.
-					s.FilterDustScratch(dlg.Radius, dlg.Threshold, ProcessAlpha ? 4 : 0);
+					s.FilterDustScratch(dlg.Radius, dlg.Threshold, dlg.IsProcessAlphaChannel ? (int)AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha : 0);
 					SaveState();
 				}
 			} 
@@ -3717,8 +3716,7 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					bool ProcessAlpha = dlg.IsProcessAlphaChannel;
-					s.FilterMedian(dlg.Radius, ProcessAlpha ? 4 : 0);
+					s.FilterMedian(dlg.Radius, dlg.IsProcessAlphaChannel ? (int)AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha : 0);
 					SaveState();
 				}
 			} 
@@ -3739,7 +3737,7 @@ namespace AxImages
 			// filter
 			try 
 			{
-				SelectedPage.FilterDespeckle(4);
+				SelectedPage.FilterDespeckle((int)AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha);
 				SaveState();
 			} 
 			catch (Exception ex) 
