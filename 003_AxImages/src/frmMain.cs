@@ -1586,7 +1586,7 @@ namespace AxImages
 			{
 				// The dropped snapshot is a COM page this list owns, so it is released here rather
 				// than left for the finalizer.
-				if (Marshal.IsComObject(state.li[0])) Marshal.ReleaseComObject((AxImagesLib.AxPage)state.li[0]);
+				if (Marshal.IsComObject(state.li[0])) Marshal.ReleaseComObject(state.li[0]);
 				state.li.RemoveAt(0);
 				state.pos--;
 			}
@@ -2466,8 +2466,8 @@ namespace AxImages
             mnuEdit_FromClip.Enabled = (IsClipboardFormatAvailable(CF_DIB) == true);
 			mnuEdit_Remove.Enabled = (m_Pages.Length > 0);
 			mnuEdit_Copy.Enabled = (m_Pages.Length > 0);
-			mnuEdit_Cut.Enabled = (bool)(mnuEdit_Copy.Enabled);
-			mnuEdit_CopyToClip.Enabled = (bool)(mnuEdit_Copy.Enabled);
+			mnuEdit_Cut.Enabled = mnuEdit_Copy.Enabled;
+			mnuEdit_CopyToClip.Enabled = mnuEdit_Copy.Enabled;
 		}
 
 		private void mnuEdit_undo_Click(object sender, System.EventArgs e)
@@ -4509,7 +4509,7 @@ namespace AxImages
         }
         public static int DS_GET_ECODE(int x)
         {
-            return (int)(x & 0xffff);
+            return x & 0xffff;
         }
         public static int DS_GET_SEV(int x)
         {
