@@ -1601,8 +1601,7 @@ namespace AxImages
 
 		private void SaveState() 
 		{
-			int ind = tabControl.SelectedIndex;
-			SaveState(ind);
+			SaveState(tabControl.SelectedIndex);
 		}
 
 		/// <summary>
@@ -1808,9 +1807,7 @@ namespace AxImages
 					img.InsertPageCopy(m_Pages[i], -1);
 					if (i > 0) 
 					{
-						AxImagesLib.AxPage srcPage = m_Pages[0];
-						AxImagesLib.AxPage outPage = img.get_Page(i);
-						outPage.CopyFormatParamsFrom(srcPage);
+						img.get_Page(i).CopyFormatParamsFrom(m_Pages[0]);
 					}
 				}
 
@@ -2726,8 +2723,7 @@ namespace AxImages
 				frmBrightness dlg = new frmBrightness(SelectedPage, frmBrightness.Operation.OP_BRIGHTNESS);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					AxImagesLib.AxPage p = dlg.NewPage;
-					m_Pages.Replace(p, tabControl.SelectedIndex);
+					m_Pages.Replace(dlg.NewPage, tabControl.SelectedIndex);
 					SelectedViewer.BindToPage (m_Pages[tabControl.SelectedIndex]);
 					SaveState();
 				}
@@ -2755,8 +2751,7 @@ namespace AxImages
 				frmBrightness dlg = new frmBrightness(SelectedPage, frmBrightness.Operation.OP_CONTRAST);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					AxImagesLib.AxPage p = dlg.NewPage;
-					m_Pages.Replace(p, tabControl.SelectedIndex);
+					m_Pages.Replace(dlg.NewPage, tabControl.SelectedIndex);
 					SelectedViewer.BindToPage (m_Pages[tabControl.SelectedIndex]);
 					SaveState();
 				}
@@ -2801,8 +2796,7 @@ namespace AxImages
 				frmBrightness dlg = new frmBrightness(SelectedPage, frmBrightness.Operation.OP_GAMMA);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					AxImagesLib.AxPage p = dlg.NewPage;
-					m_Pages.Replace(p, tabControl.SelectedIndex);
+					m_Pages.Replace(dlg.NewPage, tabControl.SelectedIndex);
 					SelectedViewer.BindToPage (m_Pages[tabControl.SelectedIndex]);
 					SaveState();
 				}
@@ -2826,8 +2820,7 @@ namespace AxImages
 				frmBrightness dlg = new frmBrightness(SelectedPage, frmBrightness.Operation.OP_HLS);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					AxImagesLib.AxPage p = dlg.NewPage;
-					m_Pages.Replace(p, tabControl.SelectedIndex);
+					m_Pages.Replace(dlg.NewPage, tabControl.SelectedIndex);
 					SelectedViewer.BindToPage (m_Pages[tabControl.SelectedIndex]);
 					SaveState();
 				}
@@ -2851,8 +2844,7 @@ namespace AxImages
 				frmBrightness dlg = new frmBrightness(SelectedPage, frmBrightness.Operation.OP_COLORBALANCE);
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					AxImagesLib.AxPage p = dlg.NewPage;
-					m_Pages.Replace(p, tabControl.SelectedIndex);
+					m_Pages.Replace(dlg.NewPage, tabControl.SelectedIndex);
 					SelectedViewer.BindToPage (m_Pages[tabControl.SelectedIndex]);
 					SaveState();
 				}
@@ -4428,8 +4420,7 @@ namespace AxImages
 			{
 				try 
 				{
-					int ind = tabControl.SelectedIndex;
-					return GetViewer(ind);
+					return GetViewer(tabControl.SelectedIndex);
 				}
 				catch (Exception ex) 
 				{
@@ -4445,8 +4436,7 @@ namespace AxImages
 			{
 				try 
 				{
-					int ind = tabControl.SelectedIndex;
-					return m_Pages[ind];
+					return m_Pages[tabControl.SelectedIndex];
 				}
 				catch (Exception ex) 
 				{
@@ -4531,8 +4521,7 @@ namespace AxImages
                 Common.ErrorBox(this, ex.Message);
                 return;
             }
-            int err = s.LastError;
-            ShowErrorInfo(this, err);
+            ShowErrorInfo(this, s.LastError);
         }
 
         /// <summary>
