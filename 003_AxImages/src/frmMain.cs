@@ -3873,12 +3873,12 @@ namespace AxImages
 				// deselected and deleted before ReleasePageDC returns the DC to the page.
 				s.CreatePageDC(0, out dc, 0, 0, 0, 0);
 				hFont = GetStockObject(DEFAULT_GUI_FONT);
-				LOGFONT lolfont;
-				GetObject(hFont, LOGFONT_SIZE, out lolfont);
+				LOGFONT logfont;
+				GetObject(hFont, LOGFONT_SIZE, out logfont);
 				// A negative lfHeight selects the character height in device units. 20 pt at 96
 				// dpi gives -MulDiv(20, 96, 72) = -27.
-				lolfont.lfHeight = -MulDiv(20, GetDeviceCaps(dc, LOGPIXELSY), 72); 
-				hFont = CreateFontIndirect(ref lolfont);
+				logfont.lfHeight = -MulDiv(20, GetDeviceCaps(dc, LOGPIXELSY), 72); 
+				hFont = CreateFontIndirect(ref logfont);
 				int old_font = SelectObject(dc, hFont);
 				RECT r;
 				SetRect(out r, 0, 0, w, h);
