@@ -772,7 +772,7 @@ Partial Public Class frmMain
 
         Try
             ' Despeckle takes no options from the user. Its argument is fixed.
-            SelectedPage.FilterDespeckle(4)
+            SelectedPage.FilterDespeckle(AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha)
             SaveState()
         Catch ex As Exception
             ShowErrorInfo(ex)

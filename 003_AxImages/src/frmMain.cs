@@ -3682,7 +3682,7 @@ namespace AxImages
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
 					AxImagesLib.AxPage s = SelectedPage;
-					// 4 selects alpha-channel processing. 0 leaves alpha untouched.
+					// AXI_Color_UseAlpha selects alpha-channel processing. 0 leaves alpha untouched.
 					s.FilterDustScratch(dlg.Radius, dlg.Threshold, dlg.IsProcessAlphaChannel ? (int)AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha : 0);
 					SaveState();
 				}
