@@ -910,40 +910,40 @@ namespace ScanerDemo
 			String str;
 			switch (hr)
 			{
-				case -1:
+				case Twain_Def.Twain_Err:
 					str = "  >>> 'Twain_Err': General error in TWAIN library";
 					break;
-				case -2:
+				case Twain_Def.Twain_Err_NoDll:
 					str = "  >>> 'Twain_Err_NoDll': there is no TWAIN_32.dll installed in the system";
 					break;
-				case -3:
+				case Twain_Def.Twain_Err_BadDll:
 					str = "  >>> 'Twain_Err_BadDll': TWAIN_32.dll is corrupted and dosen't containe proper functions";
 					break;
-				case -4:
+				case Twain_Def.Twain_Err_NO_DSM:
 					str = "  >>> 'Twain_Err_NO_DSM': No Data Source Manager";
 					break;
-				case -5:
+				case Twain_Def.Twain_Err_NO_DS:
 					str = "  >>> 'Twain_Err_NO_DS': No Data Source";
 					break;
-				case -6:
+				case Twain_Def.Twain_Err_Canceled:
 					str = "  >>> 'Twain_Err_Canceled': Operation canseled by the user";
 					break;
-				case -7:
+				case Twain_Def.Twain_Err_Failure:
 					str = "  >>> 'Twain_Err_Failure': Operation failed";
 					break;
-				case -8:
+				case Twain_Def.Twain_Err_InvalidArg:
 					str = "  >>> 'Twain_Err_InvalidArg': Invalid argument";
 					break;
-				case -9:
+				case Twain_Def.Twain_Err_SetFailed:
 					str = "  >>> 'Twain_Err_SetFailed': Set capability failed";
 					break;
-				case -10:
+				case Twain_Def.Twain_Err_WrongSeq:
 					str = "  >>> 'Twain_Err_WrongSeq': Wrong sequanca";
 					break;
-				case -11:
+				case Twain_Def.Twain_Err_Unsupported:
 					str = "  >>> 'Twain_Err_Unsupported': Unsupported capability";
 					break;
-				case -12:
+				case Twain_Def.Twain_Err_NO_DS_Sel:
 					str = "  >>> 'Twain_Err_NO_DS_Sel': No Data Source selected";
 					break;
 				default:
@@ -978,29 +978,29 @@ namespace ScanerDemo
 			switch (uStatus)
 			{
 				// For 0 the prefix already appended stays in the message with nothing after it.
-				case 0:		return; // no previous call or previouse call was successful
-				case 1:		str += "TWCC_BUMMER   -> Failure due to unknown causes"; break;
-				case 2:		str += "TWCC_LOWMEMORY   -> Not enough memory to perform operation"; break;
-				case 3:		str += "TWCC_NODS   -> No Data Source"; break;
-				case 4:		str += "TWCC_MAXCONNECTIONS   -> DS is connected to max possible applications"; break;
-				case 5:		str += "TWCC_OPERATIONERROR   -> DS or DSM reported error, application shouldn't"; break;
-				case 6:		str += "TWCC_BADCAP   -> Unknown capability"; break;
-				case 9:		str += "TWCC_BADPROTOCOL   -> Unrecognized MSG DG DAT combination"; break;
-				case 10:	str += "TWCC_BADVALUE   -> Data parameter out of range"; break;
-				case 11:	str += "TWCC_SEQERROR   -> DG DAT MSG out of expected sequence"; break;
-				case 12:	str += "TWCC_BADDEST   -> Unknown destination Application/Source in DSM_Entry"; break;
-				case 13:	str += "TWCC_CAPUNSUPPORTED   -> Capability not supported by source"; break;
-				case 14:	str += "TWCC_CAPBADOPERATION   -> Operation not supported by capability"; break;
-				case 15:	str += "TWCC_CAPSEQERROR   -> Capability has dependancy on other capability"; break;
-				case 16:	str += "TWCC_DENIED   -> File System operation is denied (file is protected)"; break;
-				case 17:	str += "TWCC_FILEEXISTS   -> Operation failed because file already exists"; break;
-				case 18:	str += "TWCC_FILENOTFOUND   -> File not found"; break;
+				case Twain_Def.TWCC_SUCCESS:		return; // no previous call or previouse call was successful
+				case Twain_Def.TWCC_BUMMER:		str += "TWCC_BUMMER   -> Failure due to unknown causes"; break;
+				case Twain_Def.TWCC_LOWMEMORY:		str += "TWCC_LOWMEMORY   -> Not enough memory to perform operation"; break;
+				case Twain_Def.TWCC_NODS:		str += "TWCC_NODS   -> No Data Source"; break;
+				case Twain_Def.TWCC_MAXCONNECTIONS:		str += "TWCC_MAXCONNECTIONS   -> DS is connected to max possible applications"; break;
+				case Twain_Def.TWCC_OPERATIONERROR:		str += "TWCC_OPERATIONERROR   -> DS or DSM reported error, application shouldn't"; break;
+				case Twain_Def.TWCC_BADCAP:		str += "TWCC_BADCAP   -> Unknown capability"; break;
+				case Twain_Def.TWCC_BADPROTOCOL:		str += "TWCC_BADPROTOCOL   -> Unrecognized MSG DG DAT combination"; break;
+				case Twain_Def.TWCC_BADVALUE:	str += "TWCC_BADVALUE   -> Data parameter out of range"; break;
+				case Twain_Def.TWCC_SEQERROR:	str += "TWCC_SEQERROR   -> DG DAT MSG out of expected sequence"; break;
+				case Twain_Def.TWCC_BADDEST:	str += "TWCC_BADDEST   -> Unknown destination Application/Source in DSM_Entry"; break;
+				case Twain_Def.TWCC_CAPUNSUPPORTED:	str += "TWCC_CAPUNSUPPORTED   -> Capability not supported by source"; break;
+				case Twain_Def.TWCC_CAPBADOPERATION:	str += "TWCC_CAPBADOPERATION   -> Operation not supported by capability"; break;
+				case Twain_Def.TWCC_CAPSEQERROR:	str += "TWCC_CAPSEQERROR   -> Capability has dependancy on other capability"; break;
+				case Twain_Def.TWCC_DENIED:	str += "TWCC_DENIED   -> File System operation is denied (file is protected)"; break;
+				case Twain_Def.TWCC_FILEEXISTS:	str += "TWCC_FILEEXISTS   -> Operation failed because file already exists"; break;
+				case Twain_Def.TWCC_FILENOTFOUND:	str += "TWCC_FILENOTFOUND   -> File not found"; break;
 				// Case order has no effect; 19 and 20 are matched by value.
-				case 20:	str += "TWCC_PAPERJAM   -> The feeder is jammed"; break;
-				case 19:	str += "TWCC_NOTEMPTY   -> Operation failed because directory is not empty"; break;
-				case 21:	str += "TWCC_PAPERDOUBLEFEED   -> The feeder detected multiple pages"; break;
-				case 22:	str += "TWCC_FILEWRITEERROR   -> Error writing the file (meant for things like disk full conditions)"; break;
-				case 23:	str += "TWCC_CHECKDEVICEONLINE   -> The device went offline prior to or during this operation"; break;
+				case Twain_Def.TWCC_PAPERJAM:	str += "TWCC_PAPERJAM   -> The feeder is jammed"; break;
+				case Twain_Def.TWCC_NOTEMPTY:	str += "TWCC_NOTEMPTY   -> Operation failed because directory is not empty"; break;
+				case Twain_Def.TWCC_PAPERDOUBLEFEED:	str += "TWCC_PAPERDOUBLEFEED   -> The feeder detected multiple pages"; break;
+				case Twain_Def.TWCC_FILEWRITEERROR:	str += "TWCC_FILEWRITEERROR   -> Error writing the file (meant for things like disk full conditions)"; break;
+				case Twain_Def.TWCC_CHECKDEVICEONLINE:	str += "TWCC_CHECKDEVICEONLINE   -> The device went offline prior to or during this operation"; break;
 				default:	str += "   -> something unexpectable !?"; break;
 			}
 		}
