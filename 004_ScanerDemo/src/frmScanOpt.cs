@@ -79,29 +79,29 @@ namespace ScanerDemo
 		/// </summary>
 		UnitsInfo[] m_UnitsData = new UnitsInfo[] 
 		{
-			new UnitsInfo(0x0001,"Inches"),
-			new UnitsInfo(0x0002,"Centimeters"),
-			new UnitsInfo(0x0004,"Picas"),
-			new UnitsInfo(0x0008,"Points"),
-			new UnitsInfo(0x0010,"Twips"),
-			new UnitsInfo(0x0020,"Pixels")
+			new UnitsInfo(Twain_Def.UNITS_INCHES,"Inches"),
+			new UnitsInfo(Twain_Def.UNITS_CENTIMETERS,"Centimeters"),
+			new UnitsInfo(Twain_Def.UNITS_PICAS,"Picas"),
+			new UnitsInfo(Twain_Def.UNITS_POINTS,"Points"),
+			new UnitsInfo(Twain_Def.UNITS_TWIPS,"Twips"),
+			new UnitsInfo(Twain_Def.UNITS_PIXELS,"Pixels")
 		};
 		UnitsInfo[] m_PixelTypeData = new UnitsInfo[] 
 		{
-			new UnitsInfo(0x0001,"Black & White"),
-			new UnitsInfo(0x0002,"Gray"),
-			new UnitsInfo(0x0004,"RGB"),
-			new UnitsInfo(0x0008,"Palette")
+			new UnitsInfo(Twain_Def.PT_BW,"Black & White"),
+			new UnitsInfo(Twain_Def.PT_GRAY,"Gray"),
+			new UnitsInfo(Twain_Def.PT_RGB,"RGB"),
+			new UnitsInfo(Twain_Def.PT_PALETTE,"Palette")
 		};
 		UnitsInfo[] m_BppData = new UnitsInfo[] 
 		{
-			new UnitsInfo(0x0001,"1 bpp"),
-			new UnitsInfo(0x0002,"2 bpp"),
-			new UnitsInfo(0x0004,"4 bpp"),
-			new UnitsInfo(0x0008,"8 bpp"),
-			new UnitsInfo(0x0010,"16 bpp"),
-			new UnitsInfo(0x0020,"24 bpp"),
-			new UnitsInfo(0x0040,"32 bpp")
+			new UnitsInfo(Twain_Def.BITS_1,"1 bpp"),
+			new UnitsInfo(Twain_Def.BITS_2,"2 bpp"),
+			new UnitsInfo(Twain_Def.BITS_4,"4 bpp"),
+			new UnitsInfo(Twain_Def.BITS_8,"8 bpp"),
+			new UnitsInfo(Twain_Def.BITS_16,"16 bpp"),
+			new UnitsInfo(Twain_Def.BITS_24,"24 bpp"),
+			new UnitsInfo(Twain_Def.BITS_32,"32 bpp")
 		};
 		TwainHelper m_helper = null;		
 		
