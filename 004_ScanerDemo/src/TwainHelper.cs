@@ -887,7 +887,7 @@ namespace ScanerDemo
 			if (hr < 0)
 			{
 				String str = "";
-				ThrowError(hr, ref str);
+				FormatError(hr, ref str);
 				AddLog(str);
 				return false;
 			}
@@ -903,9 +903,9 @@ namespace ScanerDemo
 		/// </summary>
 		/// <param name="hr">code of error</param>
 		/// <param name="error">message</param>
-		private void ThrowError(int hr, ref string error)
+		private void FormatError(int hr, ref string error)
 		{
-			// Despite its name this only builds the message and never throws. Codes -1 to -12 have
+			// This only builds the message and never throws. Codes -1 to -12 have
 			// fixed texts; any other code is reported by number.
 			String str;
 			switch (hr)
