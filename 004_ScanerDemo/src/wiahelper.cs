@@ -384,7 +384,7 @@ namespace ScanerDemo
         /// <summary>
         /// Only reads the optical Y resolution into val; nothing is set on the device.
         /// </summary>
-        public void SetOpticalYRes(out int val)
+        public void GetOpticalYRes(out int val)
         {
             if (m_object == 0)
             {
