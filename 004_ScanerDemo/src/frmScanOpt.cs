@@ -736,12 +736,12 @@ namespace ScanerDemo
 		/// <param name="ec">ExCatcher with error handlers</param>
 		private void LoadXYResolution(ExCatcher ec)
 		{
-			float minV, maxV, stepV, curV;
+			float minV, maxV, defV, curV;
 			try
 			{
-				// Only the current value is shown. The min, max and step values are read but not
+				// Only the current value is shown. The min, max and default values are read but not
 				// used.
-				m_helper.GetXResolutionInfo(out minV,out maxV, out curV, out stepV);
+				m_helper.GetXResolutionInfo(out minV,out maxV, out curV, out defV);
 				txtXRes.Text = curV.ToString();
 			}
 			catch(System.Exception exc)
@@ -750,7 +750,7 @@ namespace ScanerDemo
 			}
 			try
 			{
-				m_helper.GetYResolutionInfo(out minV,out maxV, out curV, out stepV);
+				m_helper.GetYResolutionInfo(out minV,out maxV, out curV, out defV);
 				txtYRes.Text = curV.ToString();
 			}
 			catch(System.Exception exc)
