@@ -76,7 +76,7 @@ namespace ScanerDemo
 		/// The high bit of a library result marks failure, so any result with bit 31 clear counts
 		/// as success, including positive values.
 		/// </summary>
-		public static bool IS_IMG__SUCCESSFUL(int x) { return (((x) & unchecked((int)0x80000000)) == 0); }
+		public static bool IS_IMG_SUCCESSFUL(int x) { return (((x) & unchecked((int)0x80000000)) == 0); }
 		public static bool IS_IMG_FAILED(int x) { return (((x) & unchecked((int)0x80000000)) != 0); }
 
 		[DllImport("ixclib30", EntryPoint = "IMG_ImageCreateEmpty")]    
