@@ -278,7 +278,7 @@ namespace ScanerDemo
 		/// </summary>
 		private double I2L(double x)
 		{
-			return (int)(x*(double)72);
+			return (int)(x*72);
 		}
 
 		/// <summary>
