@@ -311,11 +311,11 @@ Partial Public Class frmMain
                 Dim frm As New frmDeskew(m_DeskewData, "Deskew Options")
                 If DialogResult.OK = frm.ShowDialog(Me) Then
                     ' Here we using try-catch loop b/c sometimes 8-bpp palette images 
-                    ' need deskewing with color. So if deskewing of 8-bpp with MASK_COLOR falls
-                    ' we recall deskew with COLOR_8BPP flag to look for alpha channel for 32-bpp images
+                    ' need deskewing with color. So if deskewing of 8-bpp with AXI_Color_AddColor falls
+                    ' we recall deskew with AXI_Color_Nearest to look for alpha channel for 32-bpp images
                     ' or using 8-bit palette for 24-bpp images. 
                     Try
-                        ' MASK_COLOR is tried first. The COLOR_8BPP call in the Catch runs only
+                        ' AXI_Color_AddColor is tried first. The AXI_Color_Nearest call in the Catch runs only
                         ' when this call throws.
                         .Deskew(frm.BgColor, frm.RotateType, AxImagesLib.AXC_ColorFlags.AXI_Color_AddColor)
                     Catch
@@ -672,8 +672,8 @@ Partial Public Class frmMain
             If DialogResult.OK = frm.ShowDialog(Me) Then
                 Dim size As Size = frm.XYAmounts
                 Dim mt As AxImagesLib.AXC_MosaicType
-                ' The dialog's extended option selects MOSAIC_TYPE_EXTENDED. Otherwise
-                ' MOSAIC_TYPE_OLD is used.
+                ' The dialog's extended option selects AXI_MosaicType_Average. Otherwise
+                ' AXI_MosaicType_Simple is used.
                 If frm.IsExtendedFilter Then
                     mt = AxImagesLib.AXC_MosaicType.AXI_MosaicType_Average
                 Else
@@ -700,7 +700,7 @@ Partial Public Class frmMain
             If DialogResult.OK = frm.ShowDialog(Me) Then
                 With SelectedPage
                     ' The rectangle spans the whole page from the origin to Width and Height.
-                    ' Noise uses MULTIPLE_SEEDS no matter what the dialog holds.
+                    ' Noise uses AXI_NoiseType_Simple no matter what the dialog holds.
                     .FilterNoise(0, 0, .Width, .Height, frm.Noise, AxImagesLib.AXC_NoiseType.AXI_NoiseType_Simple)
                     SaveState()
                 End With
@@ -722,7 +722,7 @@ Partial Public Class frmMain
                 With SelectedPage
                     Dim flags As AxImagesLib.AXC_ColorFlags
                     ' The alpha channel is processed only when the user asks for it. Otherwise
-                    ' COLOR_NONE is passed.
+                    ' no flag (0) is passed.
                     If frm.IsProcessAlphaChannel Then
                         flags = AxImagesLib.AXC_ColorFlags.AXI_Color_UseAlpha
                     Else
@@ -748,7 +748,7 @@ Partial Public Class frmMain
             If DialogResult.OK = frm.ShowDialog(Me) Then
                 With SelectedPage
                     Dim flags As AxImagesLib.AXC_ColorFlags
-                    ' COLOR_NONE is the default and is replaced by ALPHA only when the dialog
+                    ' No flag (0) is the default and is replaced by AXI_Color_UseAlpha only when the dialog
                     ' requests alpha processing.
                     flags = 0
                     If frm.IsProcessAlphaChannel Then

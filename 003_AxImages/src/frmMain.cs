@@ -3090,8 +3090,8 @@ namespace AxImages
 				frmDeskew dlg = new frmDeskew(m_DeskewData, "Deskew Options");
 				if (DialogResult.OK == dlg.ShowDialog(this)) 
 				{
-					// Shaded colour handling is tried first. If the page format rejects it, the
-					// call is retried with the extra-colour flag. The same two-step pattern is
+					// AXI_Color_AddColor is tried first. If the page format rejects it, the
+					// call is retried with AXI_Color_Nearest. The same two-step pattern is
 					// used by the rotate, place, tile, blend and fill operations below.
 					try
 					{
